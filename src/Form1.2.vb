@@ -25,7 +25,7 @@ Partial Public Class Form1
     ReadOnly Items As String() = {"jpg", "gif", "png", "bmp", "pdf", "mp4", "mp3", "wmv", "zip"}
 
     'ダウンロードのチャンネルOPENに関する変数定義
-    Dim Busy As Boolean = False
+    Friend Busy As Boolean = False
     ReadOnly Instruction As New StringBuilder("No Instruction", 500)
 
     Public Hash(0) As String

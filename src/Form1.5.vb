@@ -18,7 +18,7 @@ Partial Public Class Form1
             ' Then the whole line is written at once.
             If item.EndsWith(vbCrLf) Then
                 Log += item.Replace(vbCrLf, "")
-                Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, Text.Encoding.Default)
+                Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
                 Dw.WriteLine(Dbreak & Log)
                 Dw.Close()
                 Log = ""
@@ -48,7 +48,7 @@ Partial Public Class Form1
             Next
             If item.EndsWith(vbCrLf) Then
                 Log += item.Replace(vbCrLf, "")
-                Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, Text.Encoding.Default)
+                Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
                 Dw.WriteLine(Dbreak & Log)
                 Dw.Close()
                 Log = ""
@@ -68,7 +68,7 @@ Partial Public Class Form1
         ' CRLF is folded to LF first so that Split yields one line per WriteLine, whichever line
         ' ending Mes used.
         Mes = Mes.Replace(vbCrLf, vbLf)
-        Dim Dw As New StreamWriter(Folder & "\ErrorLog.txt", Newly, Text.Encoding.Default)
+        Dim Dw As New StreamWriter(Folder & "\ErrorLog.txt", Newly, System.Text.Encoding.Default)
         For Each s As String In Split(Mes, vbLf)
             Dw.WriteLine(s)
         Next
