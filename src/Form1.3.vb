@@ -400,6 +400,7 @@ Partial Public Class Form1
             End If
         End If
 
+        Folder = TextBox4.Text
         If UsehDownLoadto = False Then
             Debug("***** " & TextBox10.Text & " ***** NewURL" & vbCrLf, True, SiteFolder, 0)
         End If
@@ -410,7 +411,6 @@ Partial Public Class Form1
             Dim originalURL As String
             originalURL = TextBox1.Text
             targetURL = TextBox1.Text
-            Folder = TextBox4.Text
             LoopCount = 0
             resultD = 0
 

@@ -139,7 +139,7 @@ Partial Public Class Form1
                             Debug("-------------" & vbNewLine, True, AllowItem, Layer)
                             Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, AllowItem, Layer)
                             If UseTitlename Then
-                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle.Substring(1) & vbNewLine, True, AllowItem, Layer)
+                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle & vbNewLine, True, AllowItem, Layer)
                             Else
                                 Debug("【SaveFolder】= " & TextBox4.Text & vbNewLine, True, AllowItem, Layer)
                             End If
@@ -259,7 +259,7 @@ Partial Public Class Form1
                             Debug("【回帰解析Pattern】= " & Pattern & vbNewLine, True, AllowItem, Layer)
                             Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, AllowItem, Layer)
                             If UseTitlename Then
-                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle.Substring(1) & vbNewLine, True, AllowItem, Layer)
+                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle & vbNewLine, True, AllowItem, Layer)
                             Else
                                 Debug("【SaveFolder】= " & TextBox4.Text & vbNewLine, True, AllowItem, Layer)
                             End If
@@ -685,10 +685,9 @@ Partial Public Class Form1
         Dim Contenttype As String
         Dim EncSet As Boolean
         If ThisURL = WebURL.ToString Then
-            ' The last fetched page is reused without a new request. After this or a successful
-            ' fetch, html and htmlAnalysis are one object, so a later fetch changes the text the
-            ' caller sees through html.
-            html = htmlAnalysis
+            ' The last fetched page is reused without a new request. The caller gets its own copy
+            ' of the text, so a later fetch does not change what it sees through html.
+            html = New StringBuilder(htmlAnalysis.ToString)
             Exit Sub
         End If
 
@@ -870,7 +869,7 @@ Partial Public Class Form1
                 AccessedURL = "Invalid"
             Else
                 WebURL.Replace(WebURL.ToString, ThisURL)
-                html = htmlAnalysis
+                html = New StringBuilder(htmlAnalysis.ToString)
                 AccessedURL = TextBox1.Text
             End If
 
