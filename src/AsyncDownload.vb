@@ -411,10 +411,11 @@ Public Class AsyncDownload
             If Form1.CheckBox21.Checked Then
 
                 Try
-                    ' Image.FromFile throws for any file it cannot decode, so non-image downloads
+                    ' Decoding throws for any file that is not an image, so non-image downloads
                     ' are logged here as well. The path is appended to CrushedFile.txt under
-                    ' Form1.Folder.
-                    Dim img As Image = Image.FromFile(loadedName(Section).ToString)
+                    ' Form1.Folder. The bytes are read through the file API, where Mono maps the
+                    ' backslash path, since its image loader does not.
+                    Dim img As Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(loadedName(Section).ToString)))
                     img.Dispose()
                 Catch ex As Exception
                     Form1.Label9.ForeColor = Color.Red

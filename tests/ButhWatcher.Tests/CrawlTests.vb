@@ -2,19 +2,7 @@ Imports System.IO
 
 ''' <summary>Jobs 2, 3 and 4: crawl and list, numbered ranges, list-file mode.</summary>
 Public Class CrawlTests
-    Inherits FormTest
-
-    Private Web As Site
-
-    <SetUp>
-    Public Sub Serve()
-        Web = New Site()
-    End Sub
-
-    <TearDown>
-    Public Sub StopServing()
-        Web.Dispose()
-    End Sub
+    Inherits WebTest
 
     ''' <summary>Fills the form for a listing run: item and page patterns, layers, save folder.</summary>
     Private Function Prepare(url As String, items As String, pages As String, layers As Integer) As ButhWatcher.Form1

@@ -63,11 +63,31 @@ Public MustInherit Class FormTest
     End Function
 End Class
 
+''' <summary>A form test with its own web server.</summary>
+Public MustInherit Class WebTest
+    Inherits FormTest
+
+    Protected Web As Site
+
+    <SetUp>
+    Public Sub Serve()
+        Web = New Site()
+    End Sub
+
+    <TearDown>
+    Public Sub StopServing()
+        Web.Dispose()
+    End Sub
+End Class
+
 Public Module Reflect
     Private Const Any As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
+    ''' <summary>Reads a private field, or the property behind a WithEvents variable.</summary>
     Public Function GetField(target As Object, name As String) As Object
-        Return target.GetType().GetField(name, Any).GetValue(target)
+        Dim field As FieldInfo = target.GetType().GetField(name, Any)
+        If field Is Nothing Then Return target.GetType().GetProperty(name, Any).GetValue(target)
+        Return field.GetValue(target)
     End Function
 
     Public Sub SetField(target As Object, name As String, value As Object)
@@ -127,6 +147,8 @@ Public Class Site
 
     Public ReadOnly Files As New Dictionary(Of String, Byte())
     Public ReadOnly Requests As New List(Of String)
+    ''' <summary>How long each answer waits before it is sent.</summary>
+    Public Delay As Integer = 0
     Public ReadOnly Port As Integer
     Private ReadOnly Server As TcpListener
 
@@ -158,6 +180,7 @@ Public Class Site
                     SyncLock Requests
                         Requests.Add(target)
                     End SyncLock
+                    Thread.Sleep(Delay)
                     Dim body As Byte() = Nothing
                     Dim found As Boolean = Files.TryGetValue(target.Split("?"c)(0), body)
                     Dim type As String = If(target.EndsWith(".html") OrElse target.Contains("?") OrElse target.EndsWith("/"), "text/html; charset=utf-8", "application/octet-stream")
