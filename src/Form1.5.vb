@@ -193,7 +193,7 @@ Partial Public Class Form1
         FolderBrowserDialog1.SelectedPath = Folder
         window = FolderBrowserDialog1.ShowDialog()
         If window = Windows.Forms.DialogResult.OK Then
-            Folder = FolderBrowserDialog1.SelectedPath
+            Folder = FolderBrowserDialog1.SelectedPath.Replace("/", "\")  ' Mono answers with "/"
             TextBox4.Text = Folder
         End If
     End Sub
@@ -353,7 +353,7 @@ Partial Public Class Form1
         Dim window As DialogResult = OpenFileDialog1.ShowDialog()
         If window = Windows.Forms.DialogResult.OK Then
             Dim Shortname As String
-            Shortname = OpenFileDialog1.FileName
+            Shortname = OpenFileDialog1.FileName.Replace("/", "\")  ' Mono answers with "/"
             ' For "C:\set\abc.txt" this gives "abc" as the setting name and "C:\set" as
             ' SettingFolder.
             TextBox10.Text = Shortname.Substring(Shortname.LastIndexOf("\") + 1)

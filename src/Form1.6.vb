@@ -31,6 +31,7 @@ Partial Public Class Form1
             If Repeat = False Then
                 st2 = stReader.ReadLine()
             End If
+            Repeat = False
 
             ' The first line that does not start with "[" ends loading. Continuation lines are
             ' only consumed inside the multi-line sections.
@@ -217,7 +218,7 @@ Partial Public Class Form1
         If res = Windows.Forms.DialogResult.OK Then
             ' This splits the chosen path. For example, "C:\set\abc.txt" gives SettingFolder
             ' "C:\set" and TextBox10 "abc".
-            SettingFolder = SaveFileDialog1.FileName
+            SettingFolder = SaveFileDialog1.FileName.Replace("/", "\")  ' Mono answers with "/"
             TextBox10.Text = SettingFolder.Substring(SettingFolder.LastIndexOf("\") + 1)
             SettingFolder = SettingFolder.Substring(0, SettingFolder.LastIndexOf("\"))
             TextBox10.Text = TextBox10.Text.Substring(0, TextBox10.Text.LastIndexOf("."))

@@ -291,7 +291,7 @@ Partial Public Class Form1
             OpenFileDialog1.CheckFileExists = True
             Dim Ans As DialogResult = OpenFileDialog1.ShowDialog()
             If Ans = DialogResult.OK Then
-                TextBox9.Text = OpenFileDialog1.FileName
+                TextBox9.Text = OpenFileDialog1.FileName.Replace("/", "\")  ' Mono answers with "/"
                 My.Settings.FFname = TextBox9.Text
                 ' The dialog returns a full path, so a backslash is always present and the folder
                 ' is the part before the last one.
@@ -510,6 +510,8 @@ Partial Public Class Form1
 
         SearchWord = True
         WordsCount = 0
+        ReDim Words(0)
+        ReDim WordsNum(0)
 
         ' PerformClick runs the Button1 handler synchronously while SearchWord is set. The counts
         ' read below only reflect work that handler finishes before it returns.

@@ -125,6 +125,21 @@ Public Class RuleTests
     End Sub
 
     <Test>
+    Public Sub TheDuplicateTableRegistersOnceAndJumpBypassesIt()
+        Dim f = Start()
+        Assert.IsTrue(CallPrivate(f, "HashCheck", "http://h/a.html"))
+        Assert.IsTrue(CallPrivate(f, "HashTable", "http://h/a.html"))
+        Assert.IsFalse(CallPrivate(f, "HashTable", "http://h/a.html"))
+        Assert.IsFalse(CallPrivate(f, "HashCheck", "http://h/a.html"))
+        Assert.IsTrue(CallPrivate(f, "HashCheck", "http://h/A.html"))
+        SetField(f, "Jump", True)
+        Assert.IsTrue(CallPrivate(f, "HashCheck", "http://h/a.html"))
+        Assert.IsTrue(CallPrivate(f, "HashTable", "http://h/b.html"))
+        SetField(f, "Jump", False)
+        Assert.IsTrue(CallPrivate(f, "HashCheck", "http://h/b.html"), "nothing is registered while Jump is on")
+    End Sub
+
+    <Test>
     Public Sub TheBufferHoldsFiftyAndTheFiftiethStartsTheOldest()
         Start()
         Using web As New Site()
