@@ -75,6 +75,10 @@ Partial Public Class Form1
 
     Public Sub New()
         InitializeComponent()
+        ' Mono gives each TextBox a built-in menu of its own, which would open instead of this form's.
+        For Each box As Control In Controls
+            If box.ContextMenuStrip Is ContextMenuStrip1 Then box.ContextMenu = Nothing
+        Next
     End Sub
 
     ''' <summary>

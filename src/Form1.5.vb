@@ -208,7 +208,7 @@ Partial Public Class Form1
             Pat = TextBox10.Text
         End If
         If File.Exists(Folder & "\" & Pat & "_TargetURL.txt") Then
-            Process.Start(Folder & "\" & Pat & "_TargetURL.txt")
+            Process.Start("xdg-open", """" & (Folder & "\" & Pat & "_TargetURL.txt").Replace("\", "/") & """")  ' Mono opens it through the desktop's opener
         Else
             MessageBox.Show(Pat & "_TargetURL.txt が存在しません。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
@@ -312,7 +312,7 @@ Partial Public Class Form1
     End Sub
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         If Directory.Exists(TextBox4.Text) Then
-            Process.Start(TextBox4.Text)
+            Process.Start("xdg-open", """" & TextBox4.Text.Replace("\", "/") & """")  ' Mono opens it through the desktop's opener
         Else
             MessageBox.Show(Folder & " が存在しません。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If

@@ -319,6 +319,7 @@ Partial Public Class Form1
             If System.IO.File.Exists(AidApplication) = False Then
                 MessageBox.Show("ButhTub.exeがみつかりません。", "エラー",
           MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Timer1.Start()
                 Exit Sub
             End If
 

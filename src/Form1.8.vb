@@ -277,7 +277,7 @@ Partial Public Class Form1
         ' one.
         If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
             If File.Exists(TextBox9.Text) Then
-                Process.Start(TextBox9.Text)
+                Process.Start("xdg-open", """" & TextBox9.Text.Replace("\", "/") & """")  ' Mono opens it through the desktop's opener
             Else
                 MessageBox.Show(TextBox9.Text & " が存在しません。", "Error", MessageBoxButtons.OK, _
                                                 MessageBoxIcon.Exclamation)

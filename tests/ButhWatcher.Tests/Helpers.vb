@@ -11,16 +11,6 @@ Imports System.Threading
 ''' Every test runs in a new empty working folder, where Form1 keeps Hash.dat, and starts from the
 ''' default settings.
 ''' </summary>
-<SetUpFixture>
-Public Class Workspace
-    <OneTimeSetUp>
-    Public Sub Enter()
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "bwtest-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Environment.CurrentDirectory = dir
-    End Sub
-End Class
-
 Public MustInherit Class FormTest
     Protected Work As String
 
@@ -98,6 +88,15 @@ Public Module Reflect
         Return target.GetType().GetMethod(name, Any).Invoke(target, args)
     End Function
 
+    ''' <summary>Lets the message loop run for up to the given time, or until done says so.</summary>
+    Public Sub Pump(milliseconds As Integer, Optional done As Func(Of Boolean) = Nothing)
+        Dim deadline As Date = Now.AddMilliseconds(milliseconds)
+        Do While Now < deadline AndAlso (done Is Nothing OrElse Not done())
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
     ''' <summary>Raises a control's Click event as a mouse click would.</summary>
     Public Sub Click(control As Control)
         GetType(Control).GetMethod("OnClick", Any).Invoke(control, {EventArgs.Empty})
@@ -147,6 +146,8 @@ Public Class Site
 
     Public ReadOnly Files As New Dictionary(Of String, Byte())
     Public ReadOnly Requests As New List(Of String)
+    ''' <summary>Content types other than the usual ones, by path.</summary>
+    Public ReadOnly Types As New Dictionary(Of String, String)
     ''' <summary>How long each answer waits before it is sent.</summary>
     Public Delay As Integer = 0
     Public ReadOnly Port As Integer
@@ -184,6 +185,7 @@ Public Class Site
                     Dim body As Byte() = Nothing
                     Dim found As Boolean = Files.TryGetValue(target.Split("?"c)(0), body)
                     Dim type As String = If(target.EndsWith(".html") OrElse target.Contains("?") OrElse target.EndsWith("/"), "text/html; charset=utf-8", "application/octet-stream")
+                    If Types.ContainsKey(target) Then type = Types(target)
                     If Not found Then body = Encoding.ASCII.GetBytes("not found")
                     Dim head As String = If(found, "HTTP/1.0 200 OK", "HTTP/1.0 404 Not Found") & vbCrLf &
                         "Content-Type: " & type & vbCrLf & "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
