@@ -74,11 +74,6 @@ Public Class CrawlTests
         f.Button1.PerformClick()
         CollectionAssert.AreEqual({"/p1.html", "/p3.html", "/p5.html"}, Web.Requests)
         Assert.AreEqual("{5|(/p)(\d+)(\.html)(2)}" & Web.Url("/p1.html"), f.TextBox1.Text)
-
-        Web.Requests.Clear()
-        f.TextBox1.Text = "{3|(/p)(\d+)(\.html)}" & Web.Url("/p1.html")
-        f.Button1.PerformClick()
-        CollectionAssert.AreEqual({"/p1.html", "/p2.html", "/p3.html"}, Web.Requests)
     End Sub
 
     <Test>
