@@ -4,20 +4,6 @@ Imports System.IO
 Public Class CrawlTests
     Inherits WebTest
 
-    ''' <summary>Fills the form for a listing run: item and page patterns, layers, save folder.</summary>
-    Private Function Prepare(url As String, items As String, pages As String, layers As Integer) As ButhWatcher.Form1
-        Dim f = Start()
-        f.CheckBox5.Checked = False
-        f.CheckBox12.Checked = True
-        f.TextBox1.Text = url
-        f.TextBox3.Text = items
-        f.TextBox19.Text = pages
-        f.NumericUpDown1.Value = layers
-        f.TextBox4.Text = SaveFolder
-        f.TextBox10.Text = "site"
-        Return f
-    End Function
-
     ''' <summary>The lines of a list the run wrote, without the byte-order mark.</summary>
     Private Function Listed(Optional name As String = "site_TargetURL.txt") As String()
         Return File.ReadAllLines(OutFile(name))

@@ -10,7 +10,7 @@ Public Class DownloadTests
 
     Private Shared ReadOnly Png As Byte() = Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNk+M9QDwADhgGAWjR9awAAAABJRU5ErkJggg==")
 
-    Private Function Prepare(url As String) As ButhWatcher.Form1
+    Private Shadows Function Prepare(url As String) As ButhWatcher.Form1
         Dim f = Start()
         SetField(f, "Permission", True)
         f.CheckBox5.Checked = True

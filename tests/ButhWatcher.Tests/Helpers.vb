@@ -68,6 +68,19 @@ Public MustInherit Class WebTest
     Public Sub StopServing()
         Web.Dispose()
     End Sub
+
+    ''' <summary>Fills the form for a listing run: item and page patterns, layers, save folder.</summary>
+    Protected Function Prepare(url As String, items As String, pages As String, layers As Integer) As ButhWatcher.Form1
+        Dim f = Start()
+        f.CheckBox12.Checked = True
+        f.TextBox1.Text = url
+        f.TextBox3.Text = items
+        f.TextBox19.Text = pages
+        f.NumericUpDown1.Value = layers
+        f.TextBox4.Text = SaveFolder
+        f.TextBox10.Text = "site"
+        Return f
+    End Function
 End Class
 
 Public Module Reflect

@@ -5,17 +5,7 @@ Imports System.Threading
 Public Class SurveyTests
     Inherits WebTest
 
-    Private Function Prepare(url As String, pages As String, layers As Integer) As ButhWatcher.Form1
-        Dim f = Start()
-        f.CheckBox12.Checked = True
-        f.TextBox1.Text = url
-        f.TextBox3.Text = "href=""(?<URL>[^""]+?\.jpg)"""
-        f.TextBox19.Text = pages
-        f.NumericUpDown1.Value = layers
-        f.TextBox4.Text = SaveFolder
-        f.TextBox10.Text = "site"
-        Return f
-    End Function
+    Private Const Jpg As String = "href=""(?<URL>[^""]+?\.jpg)"""
 
     <Test>
     Public Sub TheSurveyCountsEachKeyAndSavesTheList()
@@ -23,7 +13,7 @@ Public Class SurveyTests
         For Each name As String In {"a", "b", "c"}
             Web.Page("/k/" & name & ".html", "<a href=""d.html"">bird</a>")
         Next
-        Dim f = Prepare(Web.Url("/k/index.html"), "<a href=""(?<URL>[^""]+)"">(?<Key>[^<]+)</a>", 1)
+        Dim f = Prepare(Web.Url("/k/index.html"), Jpg, "<a href=""(?<URL>[^""]+)"">(?<Key>[^<]+)</a>", 1)
         For run As Integer = 1 To 2
             Dim dialogs As New Dialogs With {.Answers = {DialogResult.OK, DialogResult.Yes}}
             dialogs.Run(Sub() f.Button10.PerformClick())
@@ -37,7 +27,7 @@ Public Class SurveyTests
     <Test>
     Public Sub AVisitedPageIsSkippedUntilTheTableIsClearedOrJumpIsOn()
         Web.Page("/v/index.html", "<a href=""1.jpg"">1</a>")
-        Dim f = Prepare(Web.Url("/v/index.html"), "", 0)
+        Dim f = Prepare(Web.Url("/v/index.html"), Jpg, "", 0)
         f.CheckBox5.Checked = True
         Dim crawled = Function() File.ReadAllLines(OutFile("site_TargetURL.txt")).Count(Function(line) line = Web.Url("/v/1.jpg"))
         f.Button1.PerformClick()
@@ -78,7 +68,7 @@ Public Class SurveyTests
         Dim links As String = String.Concat(Enumerable.Range(1, 8).Select(Function(n) "<a href=""" & n & ".html"">p</a>"))
         Web.Page("/s/index.html", links)
         Web.Delay = 200
-        Dim f = Prepare(Web.Url("/s/index.html"), "href=""(?<URL>[^""]+?\.html)""", 1)
+        Dim f = Prepare(Web.Url("/s/index.html"), Jpg, "href=""(?<URL>[^""]+?\.html)""", 1)
         RunAndPress(f, 500)
         Assert.Less(Web.Requests.Count, 5)
         Assert.AreEqual("開始", f.Button1.Text)
@@ -93,7 +83,7 @@ Public Class SurveyTests
         Web.Delay = 200
         Dim list As String = Path.Combine(Work, "list.txt")
         File.WriteAllLines(list, {Web.Url("/s/index.html"), Web.Url("/t/index.html")})
-        Dim f = Prepare("", "href=""(?<URL>[^""]+?\.html)""", 1)
+        Dim f = Prepare("", Jpg, "href=""(?<URL>[^""]+?\.html)""", 1)
         f.CheckBox3.Checked = True
         f.TextBox9.Text = list
         RunAndPress(f, 300)

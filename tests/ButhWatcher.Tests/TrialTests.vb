@@ -33,7 +33,7 @@ Public Class TrialTests
         Return listed
     End Function
 
-    Private Function Prepare() As ButhWatcher.Form1
+    Private Shadows Function Prepare() As ButhWatcher.Form1
         Web.Page("/t.html", Page)
         Dim f = Start()
         f.TextBox1.Text = Web.Url("/t.html")
