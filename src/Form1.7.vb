@@ -941,4 +941,14 @@ Partial Public Class Form1
         Edit2 = True
         Pos19Text = 0
     End Sub
+
+    Private Sub PatternBox_TextChanged(sender As Object, e As EventArgs) Handles TextBox3.TextChanged, TextBox19.TextChanged
+        ' Mono's TextBox puts a bare LF where Enter is typed, while the program reads these lines by CRLF.
+        Dim box As TextBox = CType(sender, TextBox)
+        Dim lines As String = box.Text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+        If lines = box.Text Then Exit Sub
+        Dim caret As Integer = box.SelectionStart + lines.Length - box.TextLength
+        box.Text = lines
+        box.Select(caret, 0)
+    End Sub
 End Class

@@ -52,6 +52,24 @@ Public Class CrawlTests
     End Sub
 
     <Test>
+    Public Sub PatternLinesTypedWithMonosBareLineFeedRunOneByOne()
+        Web.Page("/index.html", "<a href=""img/p1.jpg"">1</a><a href=""img/p2.jpg"">2</a><a href=""a.html"">a</a><a href=""b.html"">b</a>")
+        Web.Page("/a.html", "<a href=""img/a.jpg"">a</a>")
+        Web.Page("/b.html", "<a href=""img/b.jpg"">b</a>")
+        ' Mono's TextBox leaves a bare LF where Enter is typed.
+        Dim f = Prepare(Web.Url("/index.html"), "href=""(?<URL>[^""]+?p1\.jpg)""" & vbLf & "href=""(?<URL>[^""]+?[ab2]\.jpg)""",
+                        "href=""(?<URL>a\.html)""" & vbLf & "href=""(?<URL>b\.html)""", 1)
+        f.Button1.PerformClick()
+
+        Dim list = Listed()
+        For Each item As String In {"/img/p1.jpg", "/img/p2.jpg", "/img/a.jpg", "/img/b.jpg"}
+            CollectionAssert.Contains(list, Web.Url(item))
+        Next
+        f.Button9.PerformClick()
+        Assert.AreEqual("href=""(?<URL>[^""]+?p1\.jpg)""", f.TextBox3.SelectedText)
+    End Sub
+
+    <Test>
     Public Sub ARangeCrawlsEachNumberedPageByItsStep()
         For n As Integer = 1 To 5
             Web.Page("/p" & n & ".html", "<a href=""" & n & ".jpg"">i</a>")
