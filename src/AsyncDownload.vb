@@ -78,7 +78,7 @@ Public Class AsyncDownload
     ''' <summary>
     ''' Every builder starts with non-empty text because contents are overwritten with
     ''' Replace(current, new). StringBuilder.Replace throws ArgumentException when the old value is
-    ''' empty.
+    ''' empty, so the referrer builders, which an unset Referer empties, use Clear and Append.
     ''' </summary>
     Dim PathBuild As New StringBuilder("Initial", 200)
     Dim U_ReferBuild As New StringBuilder("Initial", 200)
@@ -316,13 +316,14 @@ Public Class AsyncDownload
                 setRefer = U_Refer
             End If
             ErrorFlag = False
+            ErrorDownload = False
             ' Kept False while this call may wait below. Completion handlers that run during
             ' DoEvents then only set Remain and do not take entries themselves. It is set back to
             ' True at the end.
             ChannelBusy = False
             'Buffer[Stageイン]
             arrayURL(pointerStore).Replace(arrayURL(pointerStore).ToString, Path)
-            arrayReferer(pointerStore).Replace(arrayReferer(pointerStore).ToString, setRefer)
+            arrayReferer(pointerStore).Clear().Append(setRefer)
             ' Unique Path Name ,Saving Folderの設定
             arrayFolder(pointerStore).Replace(arrayFolder(pointerStore).ToString, SavingFolder)
             pointerStore += 1  '出力ポインタのインクリメント
@@ -339,7 +340,7 @@ Public Class AsyncDownload
             If pointerStore = pointerLoad Then
                 ' Buffer[stageアウト]
                 fileURL.Replace(fileURL.ToString, arrayURL(pointerLoad).ToString)
-                fileReferer.Replace(fileReferer.ToString, arrayReferer(pointerLoad).ToString)
+                fileReferer.Clear().Append(arrayReferer(pointerLoad).ToString)
                 fileFolder.Replace(fileFolder.ToString, arrayFolder(pointerLoad).ToString)
                 ' The entry leaves the ring before its start succeeds. If Halt or an error ends
                 ' the loop below, the entry is dropped.
@@ -401,8 +402,8 @@ Public Class AsyncDownload
     ''' <summary>
     ''' Each completion handler calls this with its slot number, and StartDownload calls it with -1.
     ''' It optionally checks the file just saved in that slot and applies a pending channel change.
-    ''' It then starts buffered entries until all Max slots are busy, the buffer is empty or Halt is
-    ''' set.
+    ''' It then starts buffered entries until all Max slots are busy or the buffer is empty. With
+    ''' Halt set it starts none and drops the waiting entries.
     ''' </summary>
     Public Sub NextAsyncDownload(ByVal Section As Integer)
         '
@@ -458,6 +459,8 @@ Public Class AsyncDownload
                 Remain = False
             End If
         Else
+            ' Halt drops the waiting entries, so no further one starts and the drain loops end.
+            If HaltDown Then pointerLoad = pointerStore : arrayNumber = 0
             If arrayNumber = 0 Then Exit Sub
             ' In 8-channel mode a finishing slot 8-15, left over from 16-channel mode, does not
             ' start another entry. The number of running transfers therefore falls back toward 8.
@@ -467,7 +470,7 @@ Public Class AsyncDownload
             Try
                 Do
                     fileURL.Replace(fileURL.ToString, arrayURL(pointerLoad).ToString)
-                    fileReferer.Replace(fileReferer.ToString, arrayReferer(pointerLoad).ToString)
+                    fileReferer.Clear().Append(arrayReferer(pointerLoad).ToString)
                     fileFolder.Replace(fileFolder.ToString, arrayFolder(pointerLoad).ToString)
 
                     ' The entry leaves the ring before its start succeeds. If Halt ends the retry
@@ -576,21 +579,21 @@ Public Class AsyncDownload
             SaveNameF.Replace(SaveNameF.ToString, savefolder.ToString & "\" & query)
             Number = 0
             ' Finds the first name not already on disk by inserting a three-digit counter before
-            ' every period of the base name. Example: if photo.jpg exists, try photo-001.jpg, then
-            ' photo-002.jpg.
+            ' every period of the base name, or after a name without one. Example: if photo.jpg
+            ' exists, try photo-001.jpg, then photo-002.jpg.
             While System.IO.File.Exists(SaveNameF.ToString)
                 Number += 1
-                query = fbase.Replace(".", "-" & Number.ToString("d3") & ".") ' BASE NAME TO NEXT FILENAME
+                query = If(fbase.Contains("."), fbase.Replace(".", "-" & Number.ToString("d3") & "."), fbase & "-" & Number.ToString("d3")) ' BASE NAME TO NEXT FILENAME
                 SaveNameF.Replace(SaveNameF.ToString, savefolder.ToString & "\" & query) ' NEXT FILENAME TO SAVENAME
 
             End While
             ' Path and Refer are the caller's shared fileURL and fileReferer builders, so the
-            ' escaped text replaces their contents as well. The save name was already taken from
-            ' the unescaped URL.
-            urlString = Uri.EscapeUriString(Path.ToString)
+            ' escaped text replaces their contents as well, and a retry gets it again. Text already
+            ' holding "%" is taken as escaped and left alone, so it is not escaped twice.
+            urlString = If(Path.ToString.Contains("%"), Path.ToString, Uri.EscapeUriString(Path.ToString))
             Path.Replace(Path.ToString, urlString)
-            urlString = Uri.EscapeUriString(Refer.ToString)
-            Refer.Replace(Refer.ToString, urlString)
+            urlString = If(Refer.ToString.Contains("%"), Refer.ToString, Uri.EscapeUriString(Refer.ToString))
+            Refer.Clear().Append(urlString)
 
         Catch e As Exception
 
@@ -598,6 +601,8 @@ Public Class AsyncDownload
             Return True
         End Try
 
+        ' The lowest free slot is the one a branch below takes; the Catch frees it again.
+        Dim slot As Integer = Array.IndexOf(flagBusy, 0)
         Try
             dlStored = False
             ErrorDownload = False ' true eventが取扱う
@@ -806,6 +811,7 @@ Public Class AsyncDownload
         Catch e As Exception
             ' A start error still returns True so the retry loops stop. ErrorDownload lets
             ' NextAsyncDownload apply FailedStop.
+            If dlStored Then flagBusy(slot) = 0
             ErrorDownload = True
             errorNum = 3
             MesError &= "AsyncDownloader Stage" & errorNum.ToString & " / " & e.Message & vbCrLf

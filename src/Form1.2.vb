@@ -165,6 +165,7 @@ Partial Public Class Form1
                 sw.Close()
             Catch ex As Exception
                 MesError = ""
+                MessageBox.Show("書き込みに失敗しました。" & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub
@@ -496,7 +497,8 @@ Partial Public Class Form1
         '上記Initialの後に実行される
 
         '引数処理
-        If Commands.Length >= 6 Then
+        ' A layer or flag argument that does not fit leaves the form as it was loaded.
+        If Commands.Length >= 6 AndAlso ArgumentsFit(Commands(4), Commands(5)) Then
             TextBox1.Text = Commands(1)        'コマンドラインの開始URL
             TextBox19.Text = Commands(2)       'コマンドラインのページパターン
             TextBox3.Text = Commands(3)      'コマンドラインアイテムパターン(当面は英数字全体)
@@ -531,6 +533,15 @@ Partial Public Class Form1
         End If
         Application.DoEvents()
     End Sub
+    ''' <summary>
+    ''' True when a command line's layer and title-subfolder arguments can be applied: the layer a
+    ''' whole number within NumericUpDown1's range, the flag a text that CBool takes.
+    ''' </summary>
+    Friend Function ArgumentsFit(layer As String, flag As String) As Boolean
+        Dim n As Integer
+        Return Integer.TryParse(layer, n) AndAlso n >= NumericUpDown1.Minimum AndAlso n <= NumericUpDown1.Maximum AndAlso
+            (Boolean.TryParse(flag, Nothing) OrElse IsNumeric(flag))
+    End Function
     ''' <summary>
     ''' Every move after start-up writes the settings to disk at once.
     ''' </summary>

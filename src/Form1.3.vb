@@ -104,7 +104,8 @@ Partial Public Class Form1
                 TextBox20.Text = Lcnt.ToString & "/" & Fmax
                 ToolTip1.SetToolTip(TextBox20, Lcnt.ToString & "/" & Fmax)
 
-                Dim objsr1 As New StreamReader(TextBox9.Text, System.Text.Encoding.Default)
+                ' Read from a copy in memory, so an exception below leaves the list file unlocked.
+                Dim objsr1 As New StreamReader(New MemoryStream(File.ReadAllBytes(TextBox9.Text)), System.Text.Encoding.Default)
                 Do
 
                     Button1.BackColor = Color.Yellow
@@ -172,6 +173,11 @@ Partial Public Class Form1
                 DownloadMain()
             Catch ex As Exception
                 MesError = ""
+                ' An error outside DownloadMain's own Try is shown, and the address box and the
+                ' button are put back as DownloadMain would.
+                MessageBox.Show("作業は中断しました。" & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                TextBox1.Text = My.Settings.URL
+                Button1.Text = "開始"
             End Try
             EnableReplaceText(True)
             TextBox20.Text = "-"
@@ -274,7 +280,7 @@ Partial Public Class Form1
             ' A start above the end counts down. Start 30, end 20 and step 2 give 28, 26 ... 20.
             If From_to(0) > From_to(1) Then FromMinus = -1 * FromMinus
         Else
-            FromMinus = 1
+            FromMinus = If(From_to(0) > From_to(1), -1, 1)
         End If
 
         If FileMode = False Then
@@ -414,6 +420,9 @@ Partial Public Class Form1
             LoopCount = 0
             resultD = 0
 
+            ' Sets SaveFolder, which every page of the range reuses, also when the first page was
+            ' already visited.
+            setChildFlder(bkFolder, targetURL)
             ' Only the first page depends on this HashCheck. Each numbered page is checked on its
             ' own in the loop.
             If HashCheck(TextBox1.Text) = True Then
@@ -424,8 +433,6 @@ Partial Public Class Form1
                     End If
                 End If
 
-                ' Sets SaveFolder, which every page of the range reuses.
-                setChildFlder(bkFolder, targetURL)
                 DownloadItems(TextBox1.Text, 0, TextBox1.Text, SaveFolder)
             End If
 
@@ -742,10 +749,10 @@ Partial Public Class Form1
                 BookMK = TextBox1.Text.Substring(Semi + 1, KugiRight - Semi - 1)
                 ' The step is read only after the third ")(". For "(a)(\d+)(b)(2)" the step is "2"
                 ' and the pattern keeps the first three groups. With fewer than three, the step is
-                ' 1.
+                ' 1; a search that found nothing is not started again from the beginning.
                 Be1 = BookMK.IndexOf(")(", 0)
-                Be1 = BookMK.IndexOf(")(", Be1 + 1)
-                Be1 = BookMK.IndexOf(")(", Be1 + 1)
+                If Be1 > -1 Then Be1 = BookMK.IndexOf(")(", Be1 + 1)
+                If Be1 > -1 Then Be1 = BookMK.IndexOf(")(", Be1 + 1)
 
                 If Be1 > -1 Then
                     Kakko = BookMK.IndexOf(")", Be1 + 1)

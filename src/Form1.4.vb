@@ -488,8 +488,10 @@ Partial Public Class Form1
             If TextBox8.Text = "" Then 'パラメータがない場合
                 If URL.IndexOf("/", 1) > 0 Then
                     header = URL.Substring(0, URL.IndexOf("/", 1))
-                    If TargetURL.IndexOf(header) > 0 Then
-                        BackURL = TargetURL.Substring(0, TargetURL.IndexOf(header))
+                    ' The search starts at index 8, past the "//" after the scheme, so a host name
+                    ' that begins like the segment is not taken for it.
+                    If TargetURL.IndexOf(header, 8) > 0 Then
+                        BackURL = TargetURL.Substring(0, TargetURL.IndexOf(header, 8))
                         RePairedURL = BackURL & URL
                     Else
                         ' Searching from index 8 skips the "//" after the scheme, so this finds
@@ -530,8 +532,8 @@ Partial Public Class Form1
             BackURL = BackURL.Substring(0, BackURL.LastIndexOf("/") + 1)
             RePairedURL = BackURL & header
         ElseIf URL.StartsWith("?") Then
-            ' The link is appended to the whole page address, including any query it already has.
-            RePairedURL = TargetURL & URL
+            ' The link replaces the query the page address already has.
+            RePairedURL = TargetURL.Split("?"c)(0) & URL
         Else
             RePairedURL = TargetURL.Substring(0, TargetURL.LastIndexOf("/") + 1) & URL
         End If

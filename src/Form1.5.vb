@@ -19,8 +19,9 @@ Partial Public Class Form1
             If item.EndsWith(vbCrLf) Then
                 Log += item.Replace(vbCrLf, "")
                 Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
-                Dw.WriteLine(Dbreak & Log)
-                Dw.Close()
+                Using Dw
+                    Dw.WriteLine(Dbreak & Log)
+                End Using
                 Log = ""
                 Application.DoEvents()
             Else
@@ -49,8 +50,9 @@ Partial Public Class Form1
             If item.EndsWith(vbCrLf) Then
                 Log += item.Replace(vbCrLf, "")
                 Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
-                Dw.WriteLine(Dbreak & Log)
-                Dw.Close()
+                Using Dw
+                    Dw.WriteLine(Dbreak & Log)
+                End Using
                 Log = ""
             Else
                 Log += item
@@ -68,11 +70,17 @@ Partial Public Class Form1
         ' CRLF is folded to LF first so that Split yields one line per WriteLine, whichever line
         ' ending Mes used.
         Mes = Mes.Replace(vbCrLf, vbLf)
-        Dim Dw As New StreamWriter(Folder & "\ErrorLog.txt", Newly, System.Text.Encoding.Default)
-        For Each s As String In Split(Mes, vbLf)
-            Dw.WriteLine(s)
-        Next
-        Dw.Close()
+        ' A failed write is shown as in Debug; Halt then keeps later calls from repeating it.
+        Try
+            Using Dw As New StreamWriter(Folder & "\ErrorLog.txt", Newly, System.Text.Encoding.Default)
+                For Each s As String In Split(Mes, vbLf)
+                    Dw.WriteLine(s)
+                Next
+            End Using
+        Catch ex As Exception
+            MessageBox.Show("書き込みに失敗しました。" & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Halt = True
+        End Try
     End Sub
     Private Sub Label1_Click_1(sender As Object, e As EventArgs) Handles Label1.Click
         Dim Pattern As String

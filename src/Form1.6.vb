@@ -21,9 +21,10 @@ Partial Public Class Form1
         Dim Repeat As Boolean
         Repeat = False
         ' This resets Instruction to "NoInstruction" so that a file without an [Instruction] tag
-        ' does not keep the previously loaded text.
-        Instruction.Replace(Instruction.ToString(), "NoInstruction")
-        stReader = New StreamReader(filename, Encoding.Default)
+        ' does not keep the previously loaded text, even an empty one.
+        Instruction.Clear().Append("NoInstruction")
+        ' Read from a copy in memory, so a value that throws below leaves the file unlocked.
+        stReader = New StreamReader(New MemoryStream(File.ReadAllBytes(filename)), Encoding.Default)
         st2 = ""
         Do
             ' When Repeat is True, st2 already holds the tag line that ended a multi-line section,
@@ -33,9 +34,9 @@ Partial Public Class Form1
             End If
             Repeat = False
 
-            ' The first line that does not start with "[" ends loading. Continuation lines are
-            ' only consumed inside the multi-line sections.
-            If st2.StartsWith("[") = False Then
+            ' The first line that does not start with "[" ends loading, as does an empty file.
+            ' Continuation lines are only consumed inside the multi-line sections.
+            If st2 Is Nothing OrElse st2.StartsWith("[") = False Then
                 Exit Do
             End If
             ' The tag keeps its closing bracket, e.g. "[Layer]3" gives tag "[Layer]" and text "3".
@@ -174,11 +175,11 @@ Partial Public Class Form1
                 Case "[Instruction]"
                     ' This replaces the whole current content with the first line. The following
                     ' untagged lines are appended after a CRLF each.
-                    Instruction.Replace(Instruction.ToString(), messageText)
+                    Instruction.Clear().Append(messageText)
                     Repeat = False
                     Do
                         st2 = stReader.ReadLine()
-                        If st2.StartsWith("[") = False Then
+                        If st2 IsNot Nothing AndAlso st2.StartsWith("[") = False Then
                             messageText = st2
                             Instruction.Append(vbCrLf & "" & messageText)
                         Else
@@ -194,7 +195,8 @@ Partial Public Class Form1
                 Case ""
                     Exit Do
             End Select
-        Loop While stReader.Peek() >= 0
+            ' A tag line that ended a section is still parsed when it is the last line.
+        Loop While Repeat OrElse stReader.Peek() >= 0
         stReader.Close()
     End Sub
 

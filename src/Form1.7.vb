@@ -259,14 +259,17 @@ Partial Public Class Form1
                                 If halfItem(1).StartsWith("^") Then
                                     ' Negation is rejected in OR mode. The dialog has only an OK
                                     ' button, so the trial always ends here and Form2 is not
-                                    ' shown.
+                                    ' shown; Timer1 is started again first.
                                     If MessageBox.Show("ORで2語目のNotは受理できません", "警告", MessageBoxButtons.OK,
                                            MessageBoxIcon.Warning,
                                            MessageBoxDefaultButton.Button1) = DialogResult.OK Then
+                                        Timer1.Start()
                                         Exit Sub
                                     End If
 
                                 End If
+                                ' Dots are escaped as in the first word.
+                                halfItem(1) = halfItem(1).Replace(".", "\.")
                                 If StrRegx(4) = "True" Then      '文字列の終わりを拡張子の後ろの">の直前に置く場合
                                     sourcePtn = "(<[^>]+?" & halfItem(1) & "[^>]*?>[^<]*?<[^>]+?>)"
                                 Else
@@ -441,7 +444,7 @@ Partial Public Class Form1
                 Rtntb12 = ""
             End If
         ElseIf Mid(str, 1, 1) = "-" Then
-            Rtntb12 = ""
+            Rtntb12 = If(checkNumber(Mid(str, 2, 1)) OrElse Mid(str, 2, 1) = "-", "", Mid(str, 2, 1))
         Else
             Rtntb12 = Mid(str, 1, 2)
         End If
@@ -672,7 +675,7 @@ Partial Public Class Form1
             TextBox2.Enabled = True
             Label2.Enabled = True
             Label2.ForeColor = Color.MediumBlue
-            CheckBox19.ForeColor = Color.MediumBlue
+            CheckBox17.ForeColor = Color.MediumBlue
         Else
             TextBox12.Enabled = True
             'パターンがトップURLの位置をにらませた状態で、子フォルダはそのショートパス上の位置意味する、子フォルダは孫フォルダのキーワード含有で表され
@@ -688,7 +691,7 @@ Partial Public Class Form1
                 Label2.Enabled = False
                 Label2.ForeColor = SystemColors.ControlText
             End If
-            CheckBox19.ForeColor = SystemColors.ControlText
+            CheckBox17.ForeColor = SystemColors.ControlText
 
         End If
     End Sub
@@ -726,8 +729,8 @@ Partial Public Class Form1
                 Me.Width = 830 * AdjScale
                 ' Keeps the widened form on screen: with winWidth 1920, X 1200 and AdjScale 1,
                 ' 1200 + 835 exceeds 1920, so X becomes 1085.
-                If Me.Location.X + 835 > winWidth Then
-                    Me.Location = New Point((winWidth - 835) * AdjScale, Me.Location.Y)
+                If Me.Location.X + 835 * AdjScale > winWidth Then
+                    Me.Location = New Point(CInt(winWidth - 835 * AdjScale), Me.Location.Y)
                 End If
 
             End If
@@ -887,7 +890,7 @@ Partial Public Class Form1
         ' Form4 signals an edit with Tag "Changed"; any other Tag leaves the instruction as it
         ' was.
         If frm4.Tag = "Changed" Then
-            Instruction.Replace(Instruction.ToString, frm4.TextBox1.Text)
+            Instruction.Clear().Append(frm4.TextBox1.Text)
         End If
 
     End Sub

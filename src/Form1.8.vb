@@ -150,10 +150,11 @@ Partial Public Class Form1
         Dim Posi As Integer = PosText
         Dim pLength As Integer
 
-        ' A start beyond the text, which happens when the text was shortened since the last press,
-        ' begins again from 0.
-        If PosText > Pat.Length Then PosText = 0
-        If Pat.IndexOf(ControlChars.CrLf, PosText) > 0 Then
+        ' A start at or beyond the end, which happens after the last line was selected from a text
+        ' ending in a break or when the text was shortened since the last press, begins again from
+        ' 0. A break at index 0, an empty first line, counts as found.
+        If PosText >= Pat.Length Then PosText = 0
+        If Pat.IndexOf(ControlChars.CrLf, PosText) > -1 Then
             Posi = Pat.IndexOf(ControlChars.CrLf, PosText)
             If Posi = -1 Then
                 pLength = Pat.Length - PosText
@@ -162,7 +163,7 @@ Partial Public Class Form1
             End If
             ' Skip both characters of CRLF so the next line starts right after the break.
             Posi += 2
-        ElseIf Pat.IndexOf(vbCr, PosText) > 0 Then
+        ElseIf Pat.IndexOf(vbCr, PosText) > -1 Then
             Posi = Pat.IndexOf(vbCr, PosText)
             If Posi = -1 Then
                 pLength = Pat.Length - PosText

@@ -4,14 +4,12 @@ Namespace My
         Private Sub MyApplication_StartupNextInstance(sender As Object, e As ApplicationServices.StartupNextInstanceEventArgs) Handles Me.StartupNextInstance
             If e.CommandLine.Count > 0 Then
                 ' Fewer than five arguments are ignored without any message, as are arguments that
-                ' arrive while Busy is set.
+                ' arrive while Busy is set or whose layer or flag does not fit.
                 If Not e.CommandLine.Count < 5 Then
-                    If Form1.Busy = False Then
+                    If Form1.Busy = False AndAlso Form1.ArgumentsFit(e.CommandLine(3), e.CommandLine(4)) Then
                         Form1.TextBox1.Text = e.CommandLine(0)
                         Form1.TextBox19.Text = e.CommandLine(1)
                         Form1.TextBox3.Text = e.CommandLine(2)
-                        ' A non-numeric fourth argument or an out-of-range value throws here,
-                        ' after the first three text boxes have already been filled.
                         Form1.NumericUpDown1.Value = Integer.Parse(e.CommandLine(3))
                         ' Only "True", "False" or numeric text converts to the check state.
                         Form1.CheckBox1.Checked = e.CommandLine(4)

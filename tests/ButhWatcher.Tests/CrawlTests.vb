@@ -78,6 +78,13 @@ Public Class CrawlTests
         f.Button1.PerformClick()
         CollectionAssert.AreEqual({"/p1.html", "/p3.html", "/p5.html"}, Web.Requests)
         Assert.AreEqual("{5|(/p)(\d+)(\.html)(2)}" & Web.Url("/p1.html"), f.TextBox1.Text)
+
+        ' With the first page already visited, the later pages still go to this run's folder.
+        Directory.CreateDirectory(OutFile("next"))
+        f.TextBox4.Text = SaveFolder & "\next"
+        CallPrivate(f, "HashTable", Web.Url("/p1.html"))
+        f.Button1.PerformClick()
+        CollectionAssert.Contains(Listed("next/site_TargetURL.txt"), "【SaveFolder】= " & SaveFolder & "\next")
     End Sub
 
     <Test>
@@ -104,6 +111,13 @@ Public Class CrawlTests
         Dim shown = New Dialogs().Run(AddressOf f.Button1.PerformClick)
         StringAssert.StartsWith("URLの中に数字が見つかりません。", shown.Single())
         CollectionAssert.IsEmpty(Web.Requests)
+        Assert.AreEqual(top, f.TextBox1.Text)
+        Assert.AreEqual("開始", f.Button1.Text)
+
+        top = "{3|(/p)(\d+)(\.html)(x)}" & Web.Url("/p1.html")
+        f.TextBox1.Text = top
+        shown = New Dialogs().Run(AddressOf f.Button1.PerformClick)
+        StringAssert.StartsWith("作業は中断しました。", shown.Single(), "a step that is no number")
         Assert.AreEqual(top, f.TextBox1.Text)
         Assert.AreEqual("開始", f.Button1.Text)
     End Sub

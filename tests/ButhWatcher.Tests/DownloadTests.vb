@@ -63,18 +63,29 @@ Public Class DownloadTests
         Run(f)
         CollectionAssert.AreEqual(Png, File.ReadAllBytes(OutFile("x-001.jpg")))
         Assert.IsTrue(File.Exists(OutFile("web001.URL")))
+
+        ' An error log that cannot be written is reported instead of thrown at the caller.
+        File.Delete(OutFile("ErrorLog.txt"))
+        Directory.CreateDirectory(OutFile("ErrorLog.txt"))
+        Dim shown = New Dialogs().Run(Sub() CallPrivate(f, "ErrorLog", "●Error", True))
+        StringAssert.StartsWith("書き込みに失敗しました。", shown.Single())
     End Sub
 
-    <Test>
-    Public Sub Label34SwitchesBetweenEightAndSixteenChannels()
+    ''' <summary>Serves a page linking to the given number of images, each answered after a delay.</summary>
+    Private Function SlowImages(count As Integer, delay As Integer) As ButhWatcher.Form1
         Dim links As New Text.StringBuilder
-        For n As Integer = 1 To 12
+        For n As Integer = 1 To count
             Web.Files("/c/" & n & ".jpg") = Png
             links.Append("<a href=""" & n & ".jpg"">i</a>")
         Next
         Web.Page("/c/index.html", links.ToString)
-        Web.Delay = 150
-        Dim f = Prepare(Web.Url("/c/index.html"))
+        Web.Delay = delay
+        Return Prepare(Web.Url("/c/index.html"))
+    End Function
+
+    <Test>
+    Public Sub Label34SwitchesBetweenEightAndSixteenChannels()
+        Dim f = SlowImages(12, 150)
         Click(f.PictureBox11)
         Click(f.Label34)
         Assert.AreEqual("16", f.Label34.Text)
@@ -82,6 +93,22 @@ Public Class DownloadTests
         Click(f.Label34)
         Assert.AreEqual(8, Run(f))
         Assert.AreEqual(24, Directory.GetFiles(OutFile("")).Length)
+    End Sub
+
+    <Test>
+    Public Sub PressingStartAgainDropsTheDownloadsStillWaiting()
+        Dim f = SlowImages(20, 200)
+        Dim download As ButhWatcher.AsyncDownload = GetField(f, "Download")
+        Dim halt As New System.Windows.Forms.Timer With {.Interval = 20}
+        AddHandler halt.Tick, Sub()
+                                  If download.DownloadChannel = 0 Then Return
+                                  halt.Stop()
+                                  f.Button1.PerformClick()
+                              End Sub
+        halt.Start()
+        Run(f)
+        halt.Dispose()
+        Assert.LessOrEqual(Directory.GetFiles(OutFile("")).Length, 8)
     End Sub
 
 End Class

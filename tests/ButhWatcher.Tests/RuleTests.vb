@@ -23,6 +23,7 @@ Public Class RuleTests
         CollectionAssert.AreEqual({"2", "12", "/p", "2", ".html", "3"}, Range(f, "{12|(/p)(\d+)(\.html)(3)}http://h/p2.html", message))
         Assert.AreEqual("http://h/p2.html", f.TextBox1.Text)
         Assert.AreEqual("1", Range(f, "{12|(/p)(\d+)(\.html)}http://h/p2.html", message)(5))
+        CollectionAssert.AreEqual({"2", "12", "/p", "2", "html", "1"}, Range(f, "{12|(/p)(\d+)\.(html)}http://h/p2.html", message))
         Assert.IsNull(message)
         Assert.AreEqual("-99", Range(f, "{x}http://h/p1.html", message)(1))
         StringAssert.StartsWith("連番指定の {  } から数字を取得できません。", message)
@@ -65,7 +66,7 @@ Public Class RuleTests
         Assert.AreEqual("http://h.jp/z/i.jpg", repair("/z/i.jpg"))
         Assert.AreEqual("http://h.jp/i.jpg", repair("/i.jpg"))
         Assert.AreEqual("http://h.jp/i.jpg", repair("../../i.jpg"))
-        Assert.AreEqual(page & "?p=2", repair("?p=2"))
+        Assert.AreEqual("http://h.jp/a/b/page.html?p=2", repair("?p=2"))
         Assert.AreEqual("http://h.jp/a/b/i.jpg", repair("i.jpg"))
         f.TextBox8.Text = "http://root.jp/"
         Assert.AreEqual("http://root.jp/z/i.jpg", repair("/z/i.jpg"))
@@ -166,6 +167,27 @@ Public Class RuleTests
         Assert.AreEqual("photo.jpg", CallPrivate(download, "RestoreQuery", "photo.jpg?w=200"))
         Assert.AreEqual("photo.jpg", CallPrivate(download, "RestoreQuery", "view?file=photo.jpg"))
         Assert.Throws(Of TargetInvocationException)(Sub() CallPrivate(download, "RestoreQuery", "get?b.jpg"))
+    End Sub
+
+    <Test>
+    Public Sub AnEntryNeedsNoRefererIsNotEscapedTwiceAndABadAddressFreesItsSlot()
+        Start()
+        Using web As New Site()
+            web.Files("/photo") = {1}
+            web.Files("/a%20b.jpg") = {2}
+            IO.File.WriteAllBytes(IO.Path.Combine(Work, "C:", "out", "photo"), {0})
+            Dim download As New ButhWatcher.AsyncDownload With {.Folder = SaveFolder}
+            download.Download(web.Url("/photo"))
+            download.Download(web.Url("/a%20b.jpg"))
+            Assert.IsTrue(download.StartDownload())
+            Pump(5000, Function() download.DownloadChannel = 0)
+            CollectionAssert.AreEqual({1}, IO.File.ReadAllBytes(IO.Path.Combine(Work, "C:", "out", "photo-001")))
+            CollectionAssert.Contains(web.Requests, "/a%20b.jpg")
+            download.Referer = web.Url("/")
+            download.Download("http://127.0.0.1:99999/bad.jpg")
+            download.StartDownload()
+            Assert.AreEqual(0, download.DownloadChannel)
+        End Using
     End Sub
 
     <Test>

@@ -68,6 +68,26 @@ Public Class SettingsTests
         Assert.AreEqual("hand", f.TextBox10.Text)
         Assert.AreEqual("", f.TextBox7.Text)
         Assert.AreEqual("NoInstruction", GetField(f, "Instruction").ToString())
+
+        ' An empty instruction loads, and the next file replaces it; a tag after a section is read
+        ' also as the last line.
+        IO.File.WriteAllLines(file, {"[Instruction]", "[End]"})
+        CallPrivate(f, "LoadSetting", file)
+        Assert.AreEqual("", GetField(f, "Instruction").ToString())
+        IO.File.WriteAllLines(file, {"[ItemPattern]three", "[Setting]last"})
+        CallPrivate(f, "LoadSetting", file)
+        Assert.AreEqual("last", f.TextBox10.Text)
+        Assert.AreEqual("NoInstruction", GetField(f, "Instruction").ToString())
+
+        ' Form4 can empty the instruction and fill it again.
+        For Each memo As String In {"", "again"}
+            Dim edit As New Dialogs With {.OnForm = Sub(dialog)
+                                                        CType(dialog, ButhWatcher.Form4).TextBox1.Text = memo
+                                                        CType(dialog, ButhWatcher.Form4).Button1.PerformClick()
+                                                    End Sub}
+            edit.Run(Sub() Click(f.PictureBox9))
+        Next
+        Assert.AreEqual("again", GetField(f, "Instruction").ToString())
     End Sub
 
 End Class

@@ -47,6 +47,8 @@ Public Class ToolsTests
         f.Busy = True
         nextStart({"http://h/busy.html", "pp", "ii", "2", "False"})
         f.Busy = False
+        nextStart({"http://h/bad.html", "pp", "ii", "x", "False"})
+        nextStart({"http://h/bad.html", "pp", "ii", "2", "maybe"})
         Assert.AreEqual("http://h/second.html", f.TextBox1.Text)
         Dim shown = New Dialogs().Run(Sub() nextStart({}))
         CollectionAssert.AreEqual({"すでに起動しています"}, shown)
