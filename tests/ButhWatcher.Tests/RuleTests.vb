@@ -175,13 +175,13 @@ Public Class RuleTests
         Using web As New Site()
             web.Files("/photo") = {1}
             web.Files("/a%20b.jpg") = {2}
-            IO.File.WriteAllBytes(IO.Path.Combine(Work, "C:", "out", "photo"), {0})
+            IO.File.WriteAllBytes(OutFile("photo"), {0})
             Dim download As New ButhWatcher.AsyncDownload With {.Folder = SaveFolder}
             download.Download(web.Url("/photo"))
             download.Download(web.Url("/a%20b.jpg"))
             Assert.IsTrue(download.StartDownload())
             Pump(5000, Function() download.DownloadChannel = 0)
-            CollectionAssert.AreEqual({1}, IO.File.ReadAllBytes(IO.Path.Combine(Work, "C:", "out", "photo-001")))
+            CollectionAssert.AreEqual({1}, IO.File.ReadAllBytes(OutFile("photo-001")))
             CollectionAssert.Contains(web.Requests, "/a%20b.jpg")
             download.Referer = web.Url("/")
             download.Download("http://127.0.0.1:99999/bad.jpg")
