@@ -62,4 +62,12 @@ Partial Class Form1
     Friend WithEvents Label37 As Label
     Friend WithEvents CheckBox17 As CheckBox
     Friend WithEvents TextBox5 As TextBox
+    Friend WithEvents CheckBox19 As CheckBox
+    Friend WithEvents CheckBox20 As CheckBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Timer3 As Timer
+    Friend WithEvents CheckBox21 As CheckBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents PictureBox12 As PictureBox
+    Friend WithEvents Label11 As Label
 End Class
