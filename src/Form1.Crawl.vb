@@ -59,7 +59,7 @@ Partial Public Class Form1
         ' or downloaded and nothing is crawled.
         If Layer = 0 Then
             If checkItemKinds(TargetURL) Then
-                If Not UsehDownLoadto Or Not Permission Then
+                If Not UseDownload Or Not Permission Then
                     'Download対象ファイルの場合
                     Debug("【 Item URL 】= " & TargetURL & vbNewLine, True, AllowItem, Layer)
                 Else 'ダウンロードを行うが、この段階での変更は初めて。
@@ -88,7 +88,7 @@ Partial Public Class Form1
         ' WebAccessAsync writes this marker on failure, cancellation or timeout. The test is a
         ' substring match on the page text.
         If allhtml.ToString.Contains("404エラー") Then
-            If UsehDownLoadto Then HashTable(TargetURL) 'DownloadToの場合は解析済み登録。
+            If UseDownload Then HashTable(TargetURL) 'DownloadToの場合は解析済み登録。
             ' Keeps the progress count in step for a page that yields nothing.
             CountDown()
             Application.DoEvents()
@@ -128,14 +128,14 @@ Partial Public Class Form1
                         ItemLimit = mc.Count
                         CountP = 0
 
-                        If CheckBox13.Checked And UsehDownLoadto Then
+                        If CheckBox13.Checked And UseDownload Then
                             WriteShortcut(TargetURL)
                         End If
 
                         ' A page with at least one item match is marked as visited at once.
-                        If UsehDownLoadto Then HashTable(TargetURL)
+                        If UseDownload Then HashTable(TargetURL)
 
-                        If Not UsehDownLoadto Then
+                        If Not UseDownload Then
                             Debug("-------------" & vbNewLine, True, AllowItem, Layer)
                             Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, AllowItem, Layer)
                             If UseTitlename Then
@@ -177,7 +177,7 @@ Partial Public Class Form1
                                 ListURL = ReWriteItemURL(ListURL)
                                 ' Links are only listed when download mode or permission is off;
                                 ' otherwise they are downloaded.
-                                If Not UsehDownLoadto Or Not Permission Then
+                                If Not UseDownload Or Not Permission Then
                                     Debug(ListURL & vbNewLine, True, AllowItem, Layer)
                                 Else 'ダウンロードを行うが、この段階での変更は初めて。
                                     Application.DoEvents()
@@ -235,7 +235,7 @@ Partial Public Class Form1
                 ' one pass.
                 Pattern = CheckLayerLebel(PagePatArray(ChildCount - 1), Layer)
             Else
-                If UsehHmlOnly Then
+                If UseHtmlOnly Then
                     Pattern = OriginURLwhtml
                 Else
                     Pattern = OriginURLwohtml
@@ -254,7 +254,7 @@ Partial Public Class Form1
                         ItemLimit = mc.Count
                         CountP = 0
 
-                        If Not UsehDownLoadto Then
+                        If Not UseDownload Then
                             Debug("-------------" & vbNewLine, True, AllowItem, Layer)
                             Debug("【回帰解析Pattern】= " & Pattern & vbNewLine, True, AllowItem, Layer)
                             Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, AllowItem, Layer)
@@ -372,7 +372,7 @@ Partial Public Class Form1
         End If
 
         ' In download mode the page is marked visited only after all its patterns have run.
-        If UsehDownLoadto Then HashTable(TargetURL)
+        If UseDownload Then HashTable(TargetURL)
 
         CountDown() '悉皆調査Counter
         Application.DoEvents()

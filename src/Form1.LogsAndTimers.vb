@@ -294,7 +294,7 @@ Partial Public Class Form1
         Catch ex As Exception
             ErrorLog("●Item URL Download Error as Timer1" & vbCrLf & "Folder=" & TextBox4.Text & vbCrLf & ex.Message, True)
         End Try
-        If UsehDownLoadto And UseTitlename Then
+        If UseDownload And UseTitlename Then
             Label18.Text = "Folders=" & Download.NewFolder.ToString("N0")
         Else
             Label18.Text = "URLs=" & C_URL.ToString("N0")

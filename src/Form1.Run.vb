@@ -369,7 +369,7 @@ Partial Public Class Form1
         End If
 
         TotalNumber = 0
-        UsehDownLoadto = CheckBox5.Checked
+        UseDownload = CheckBox5.Checked
         UseTitlename = CheckBox1.Checked
         UseSubFpattern = CheckBox2.Checked
         UsePageURL = CheckBox12.Checked
@@ -378,7 +378,7 @@ Partial Public Class Form1
         UseItemReplace = CheckBox15.Checked      '禁則文字の置換処理
         UsePageReplace = CheckBox14.Checked      '禁則文字の置換処理
         UseItemWord = CheckBox11.Checked
-        UsehHmlOnly = CheckBox7.Checked
+        UseHtmlOnly = CheckBox7.Checked
         UseSubkey = CheckBox17.Checked
         UseChildkey = CheckBox19.Checked
         LimitLayer = Convert.ToInt32(NumericUpDown1.Value)
@@ -407,7 +407,7 @@ Partial Public Class Form1
         End If
 
         Folder = TextBox4.Text
-        If UsehDownLoadto = False Then
+        If UseDownload = False Then
             Debug("***** " & TextBox10.Text & " ***** NewURL" & vbCrLf, True, SiteFolder, 0)
         End If
 
@@ -427,7 +427,7 @@ Partial Public Class Form1
             ' own in the loop.
             If HashCheck(TextBox1.Text) = True Then
 
-                If Permission = True AndAlso UsehDownLoadto = True Then
+                If Permission = True AndAlso UseDownload = True Then
                     If Directory.Exists(TextBox4.Text) = False Then
                         My.Computer.FileSystem.CreateDirectory(TextBox4.Text)
                     End If
@@ -473,7 +473,7 @@ Partial Public Class Form1
 
                     ' A nonzero resultD is cleared and LoopCount becomes -1, so the next increment
                     ' brings it to 0.
-                    If UsehDownLoadto = True Then
+                    If UseDownload = True Then
                         If resultD = 0 Then
                         Else
                             resultD = 0
@@ -669,7 +669,7 @@ Partial Public Class Form1
         SaveFolder = TextBox4.Text
 
         ' The folder is created only when saving to disk is allowed and enabled.
-        If Permission = True AndAlso UsehDownLoadto = True Then
+        If Permission = True AndAlso UseDownload = True Then
             If Directory.Exists(TextBox4.Text) = False Then
                 My.Computer.FileSystem.CreateDirectory(TextBox4.Text)
             End If

@@ -475,7 +475,7 @@ Partial Public Class Form1
         ' drops, so Form1_Move only saves positions the user chose.
         Initial = False
         '最後に旗を倒す
-        UsehDownLoadto = CheckBox5.Checked
+        UseDownload = CheckBox5.Checked
         UseTitlename = CheckBox1.Checked
         UseSubFpattern = CheckBox2.Checked
         UsePageURL = CheckBox12.Checked
@@ -484,7 +484,7 @@ Partial Public Class Form1
         UseItemReplace = CheckBox15.Checked
         UsePageReplace = CheckBox14.Checked
         UseItemWord = CheckBox11.Checked
-        UsehHmlOnly = CheckBox7.Checked
+        UseHtmlOnly = CheckBox7.Checked
         UseSubkey = CheckBox17.Checked
         UseChildkey = CheckBox19.Checked
         '初期フォーカス

@@ -866,7 +866,7 @@ Partial Public Class Form1
 
         ' These flags are read from the checkboxes only after all of them are unchecked above, so
         ' this block must stay last.
-        UsehDownLoadto = CheckBox5.Checked
+        UseDownload = CheckBox5.Checked
         UseTitlename = CheckBox1.Checked
         UseSubFpattern = CheckBox2.Checked
         UsePageURL = CheckBox12.Checked
@@ -875,7 +875,7 @@ Partial Public Class Form1
         UseItemReplace = CheckBox15.Checked
         UsePageReplace = CheckBox14.Checked
         UseItemWord = CheckBox11.Checked
-        UsehHmlOnly = CheckBox7.Checked
+        UseHtmlOnly = CheckBox7.Checked
     End Sub
 
     Private Sub PictureBox9_Click(sender As Object, e As EventArgs) Handles PictureBox9.Click

@@ -34,17 +34,17 @@ Partial Public Class Form1
     End Sub
 
     Private Sub WriteShortcut(URL As String)
-        ' Shortcuts are written only while UsehDownLoadto is set.
-        If UsehDownLoadto = False Then Return
+        ' Shortcuts are written only while UseDownload is set.
+        If UseDownload = False Then Return
         Dim sw As StreamWriter
         Dim fname As String
 
         Try
             Dim path As String = Download.Folder
             ' The folder is created, and counted through Download.Increment, only when both
-            ' Permission and UsehDownLoadto hold.
+            ' Permission and UseDownload hold.
             If Permission Then
-                If UsehDownLoadto = True Then
+                If UseDownload = True Then
                     If Not IO.Directory.Exists(path) Then
                         My.Computer.FileSystem.CreateDirectory(path)
                         Download.Increment()

@@ -62,7 +62,7 @@ Partial Public Class Form1
     Dim SearchWord As Boolean
     Dim MesError As String
 
-    Dim UsehDownLoadto As Boolean
+    Dim UseDownload As Boolean
     Dim UseTitlename As Boolean
     Dim UseSubFpattern As Boolean
     Dim UsePageURL As Boolean
@@ -71,7 +71,7 @@ Partial Public Class Form1
     Dim UseItemReplace As Boolean
     Dim UsePageReplace As Boolean
     Dim UseItemWord As Boolean
-    Dim UsehHmlOnly As Boolean
+    Dim UseHtmlOnly As Boolean
     Dim UseSubkey As Boolean
     Dim UseChildkey As Boolean
 
