@@ -203,10 +203,10 @@ Partial Public Class Form1
         Dim SiteFolder As String
         Dim LastNumber() As String
         Dim From_to() As Long = {0, 0}
-        Dim STORIES As String
+        Dim PatternText As String
         Dim PreURL As String
         Dim AfterURL As String
-        Dim FromMinus As Integer
+        Dim RangeStep As Integer
         Dim targetURL As String
         Dim bkFolder As String
         Dim bkSubKey As String
@@ -276,11 +276,11 @@ Partial Public Class Form1
 
 
         If LastNumber(5) <> "" Then
-            FromMinus = CInt(Long.Parse(LastNumber(5)))
+            RangeStep = CInt(Long.Parse(LastNumber(5)))
             ' A start above the end counts down. Start 30, end 20 and step 2 give 28, 26 ... 20.
-            If From_to(0) > From_to(1) Then FromMinus = -1 * FromMinus
+            If From_to(0) > From_to(1) Then RangeStep = -1 * RangeStep
         Else
-            FromMinus = If(From_to(0) > From_to(1), -1, 1)
+            RangeStep = If(From_to(0) > From_to(1), -1, 1)
         End If
 
         If FileMode = False Then
@@ -327,44 +327,44 @@ Partial Public Class Form1
         C_URL = 0
         ' Only a single trailing line break is trimmed. Empty lines are skipped anyway.
         If TextBox19.Text.EndsWith(vbCrLf) = True Then
-            STORIES = TextBox19.Text.Substring(0, TextBox19.Text.Length - 2)
+            PatternText = TextBox19.Text.Substring(0, TextBox19.Text.Length - 2)
         ElseIf TextBox19.Text.EndsWith(vbCr) = True Then
-            STORIES = TextBox19.Text.Substring(0, TextBox19.Text.Length - 1)
+            PatternText = TextBox19.Text.Substring(0, TextBox19.Text.Length - 1)
         Else
-            STORIES = TextBox19.Text
+            PatternText = TextBox19.Text
         End If
-        Dim ep1() As String = Split(STORIES, vbCrLf)
+        Dim PageLines() As String = Split(PatternText, vbCrLf)
         PagePatNum = 0
-        For i = 0 To ep1.Length - 1
-            If ep1(i) <> "" Then
+        For i = 0 To PageLines.Length - 1
+            If PageLines(i) <> "" Then
                 ' The array is never cleared. When every line is empty it keeps earlier entries,
                 ' so PagePatNum is the only count to trust.
                 ReDim Preserve PagePatArray(PagePatNum)
-                PagePatArray(PagePatNum) = ep1(i)
+                PagePatArray(PagePatNum) = PageLines(i)
                 PagePatNum += 1
             End If
         Next
-        If STORIES = "" Then
+        If PatternText = "" Then
             PagePatNum = 0
         End If
         '連番を外してのpatternを設定
         If TextBox3.Text.EndsWith(vbCrLf) = True Then
-            STORIES = TextBox3.Text.Substring(0, TextBox3.Text.Length - 2)
+            PatternText = TextBox3.Text.Substring(0, TextBox3.Text.Length - 2)
         ElseIf TextBox3.Text.EndsWith(vbCr) = True Then
-            STORIES = TextBox3.Text.Substring(0, TextBox3.Text.Length - 1)
+            PatternText = TextBox3.Text.Substring(0, TextBox3.Text.Length - 1)
         Else
-            STORIES = TextBox3.Text
+            PatternText = TextBox3.Text
         End If
-        Dim ep2() As String = Split(STORIES, vbCrLf)
+        Dim ItemLines() As String = Split(PatternText, vbCrLf)
         ItemPatNum = 0
-        For i = 0 To ep2.Length - 1
-            If ep2(i) <> "" Then
+        For i = 0 To ItemLines.Length - 1
+            If ItemLines(i) <> "" Then
                 ReDim Preserve ItemPatArray(ItemPatNum)
-                ItemPatArray(ItemPatNum) = ep2(i)
+                ItemPatArray(ItemPatNum) = ItemLines(i)
                 ItemPatNum += 1
             End If
         Next
-        If STORIES = "" Then
+        If PatternText = "" Then
             ItemPatNum = 0
         End If
 
@@ -388,16 +388,15 @@ Partial Public Class Form1
             ' A "(...)" subkey is a regex whose group 1, taken from the URL, replaces the box
             ' text. The original is put back from bkSubKey at the end.
             If TextBox2.Text.StartsWith("(") = True Then
-                Dim sWork1 As String
-                sWork1 = TextBox2.Text.Substring(1)
-                sWork1 = sWork1.Substring(0, sWork1.Length - 1)
-                Dim sWork As String = sWork1
+                Dim SubkeyPattern As String
+                SubkeyPattern = TextBox2.Text.Substring(1)
+                SubkeyPattern = SubkeyPattern.Substring(0, SubkeyPattern.Length - 1)
 
-                Dim Saku As MatchCollection
-                Saku = PaternMatch(sWork, TextBox1.Text)   '連番指定のパターン
+                Dim mc As MatchCollection
+                mc = PaternMatch(SubkeyPattern, TextBox1.Text)   '連番指定のパターン
 
-                If Saku.Count > 0 Then
-                    TextBox2.Text = Saku(0).Groups(1).Value
+                If mc.Count > 0 Then
+                    TextBox2.Text = mc(0).Groups(1).Value
                 Else
                     TextBox2.Text = ""
                 End If
@@ -447,7 +446,7 @@ Partial Public Class Form1
                 ' Starts one step past the start number because that page was already fetched
                 ' above. CInt throws on values beyond Integer, and the outer Catch reports it and
                 ' halts.
-                For ff As Integer = CInt(From_to(0) + FromMinus) To CInt(From_to(1)) Step FromMinus
+                For ff As Integer = CInt(From_to(0) + RangeStep) To CInt(From_to(1)) Step RangeStep
 
                     If FileMode = False Then
                         TextBox20.Text = ff.ToString & "/" & From_to(1)
@@ -531,7 +530,7 @@ Partial Public Class Form1
 
     Private Function getWebTitle(ByVal htmlString As System.Text.StringBuilder, ByVal topChr As String) As String
         Dim htmlTitle As String = ""
-        Dim Saku As MatchCollection
+        Dim mc As MatchCollection
         Dim patternTitle As String
 
         If UseTitlename = True Then
@@ -541,10 +540,10 @@ Partial Public Class Form1
             Return ""
         End If
 
-        Saku = PaternMatch(patternTitle, htmlString.ToString)
-        If Saku.Count > 0 Then
+        mc = PaternMatch(patternTitle, htmlString.ToString)
+        If mc.Count > 0 Then
 
-            htmlTitle = Saku(0).Groups(1).Value
+            htmlTitle = mc(0).Groups(1).Value
             ' Cut to 45 characters before CheckFileName adjusts it for file names.
             If htmlTitle.Length > 45 Then
                 htmlTitle = htmlTitle.Substring(0, 45)
@@ -556,13 +555,11 @@ Partial Public Class Form1
                 If TextBox12.Text <> "" Then
 
                     If TextBox12.Text.StartsWith("(") = True Then
-                        Dim sWork1 As String
-                        sWork1 = TextBox12.Text.Substring(1)
-                        sWork1 = sWork1.Substring(0, sWork1.Length - 1)
-                        patternTitle = sWork1
-                        Saku = PaternMatch(patternTitle, htmlString.ToString)
-                        If Saku.Count > 0 Then
-                            htmlTitle = Saku(0).Groups(1).Value
+                        patternTitle = TextBox12.Text.Substring(1)
+                        patternTitle = patternTitle.Substring(0, patternTitle.Length - 1)
+                        mc = PaternMatch(patternTitle, htmlString.ToString)
+                        If mc.Count > 0 Then
+                            htmlTitle = mc(0).Groups(1).Value
                             htmlTitle = CheckFileName(htmlTitle)
                         End If
                     Else
@@ -619,7 +616,7 @@ Partial Public Class Form1
 
     Private Sub setChildFlder(ByVal Origin As String, ByVal TargetURL As String)
 
-        Dim targeWeb As New StringBuilder("initial", 5000)
+        Dim PageHtml As New StringBuilder("initial", 5000)
 
         If AddChild = True Then
             If UseChildkey = True Then
@@ -636,20 +633,20 @@ Partial Public Class Form1
                         TargetURL = TargetURL.Substring(1, TargetURL.IndexOf("}") - 1)
                     End If
 
-                    Dim sWork As String
-                    sWork = TextBox5.Text.Substring(1)
-                    sWork = sWork.Substring(0, sWork.Length - 1)
-                    Dim Saku As MatchCollection
+                    Dim ChildPattern As String
+                    ChildPattern = TextBox5.Text.Substring(1)
+                    ChildPattern = ChildPattern.Substring(0, ChildPattern.Length - 1)
+                    Dim mc As MatchCollection
                     ' CheckBox20 matches the pattern against the URL itself instead of fetching
                     ' the page.
                     If CheckBox20.Checked = True Then
-                        Saku = PaternMatch(sWork, TargetURL)
+                        mc = PaternMatch(ChildPattern, TargetURL)
                     Else
-                        WebAccessAsync(TargetURL, targeWeb, TargetURL)
-                        Saku = PaternMatch(sWork, targeWeb.ToString)
+                        WebAccessAsync(TargetURL, PageHtml, TargetURL)
+                        mc = PaternMatch(ChildPattern, PageHtml.ToString)
                     End If
-                    If Saku.Count > 0 Then
-                        TextBox4.Text = Origin & "\" & Saku(0).Groups(1).Value
+                    If mc.Count > 0 Then
+                        TextBox4.Text = Origin & "\" & mc(0).Groups(1).Value
                     Else
                         TextBox4.Text = Origin
 
@@ -714,15 +711,15 @@ Partial Public Class Form1
     ''' gives start -1 and end 0, so only the single page is fetched.
     ''' </summary>
     Private Function GetLastNumber() As String()
-        Dim BookMK As String
-        Dim Semi As Integer
+        Dim NumberPattern As String
+        Dim Bar As Integer
         Dim KugiRight As Integer
         Dim Kakko As Integer
-        Dim Be As Long
+        Dim EndNumber As Long
         Dim NoPattern As Boolean
-        Dim Be1 As Integer
+        Dim GroupJoin As Integer
         Dim start_end(5) As String
-        Dim CopyU As String
+        Dim UrlPart As String
 
         start_end(0) = "-1"
         start_end(1) = "-99"
@@ -732,8 +729,8 @@ Partial Public Class Form1
         start_end(5) = ""
 
         If TextBox1.Text.StartsWith("{") = False Then
-            Be = 0
-            start_end(1) = Be.ToString
+            EndNumber = 0
+            start_end(1) = EndNumber.ToString
             Return start_end
         End If
 
@@ -742,68 +739,68 @@ Partial Public Class Form1
             If checkPattern(TextBox1.Text.Substring(0, KugiRight + 1)) = False Then
                 Return start_end
             End If
-            Semi = TextBox1.Text.IndexOf("|")
+            Bar = TextBox1.Text.IndexOf("|")
 
-            CopyU = TextBox1.Text.Substring(KugiRight + 1)
-            If KugiRight > 0 AndAlso Semi > 0 AndAlso Semi < KugiRight Then
-                BookMK = TextBox1.Text.Substring(Semi + 1, KugiRight - Semi - 1)
+            UrlPart = TextBox1.Text.Substring(KugiRight + 1)
+            If KugiRight > 0 AndAlso Bar > 0 AndAlso Bar < KugiRight Then
+                NumberPattern = TextBox1.Text.Substring(Bar + 1, KugiRight - Bar - 1)
                 ' The step is read only after the third ")(". For "(a)(\d+)(b)(2)" the step is "2"
                 ' and the pattern keeps the first three groups. With fewer than three, the step is
                 ' 1; a search that found nothing is not started again from the beginning.
-                Be1 = BookMK.IndexOf(")(", 0)
-                If Be1 > -1 Then Be1 = BookMK.IndexOf(")(", Be1 + 1)
-                If Be1 > -1 Then Be1 = BookMK.IndexOf(")(", Be1 + 1)
+                GroupJoin = NumberPattern.IndexOf(")(", 0)
+                If GroupJoin > -1 Then GroupJoin = NumberPattern.IndexOf(")(", GroupJoin + 1)
+                If GroupJoin > -1 Then GroupJoin = NumberPattern.IndexOf(")(", GroupJoin + 1)
 
-                If Be1 > -1 Then
-                    Kakko = BookMK.IndexOf(")", Be1 + 1)
-                    start_end(5) = BookMK.Substring(Be1 + 2, Kakko - Be1 - 2)
-                    BookMK = BookMK.Substring(0, Be1 + 1)
+                If GroupJoin > -1 Then
+                    Kakko = NumberPattern.IndexOf(")", GroupJoin + 1)
+                    start_end(5) = NumberPattern.Substring(GroupJoin + 2, Kakko - GroupJoin - 2)
+                    NumberPattern = NumberPattern.Substring(0, GroupJoin + 1)
                 Else
                     start_end(5) = 1
                 End If
 
-                Dim Saku As MatchCollection
-                Saku = PaternMatch(BookMK, CopyU)   '連番指定のパターン
-                If Saku.Count > 0 Then
-                    start_end(2) = Saku(0).Groups(1).Value
-                    start_end(3) = Saku(0).Groups(2).Value
-                    start_end(4) = Saku(0).Groups(3).Value
+                Dim mc As MatchCollection
+                mc = PaternMatch(NumberPattern, UrlPart)   '連番指定のパターン
+                If mc.Count > 0 Then
+                    start_end(2) = mc(0).Groups(1).Value
+                    start_end(3) = mc(0).Groups(2).Value
+                    start_end(4) = mc(0).Groups(3).Value
                 End If
                 ' In pattern form the end number sits between "{" and "|" instead of between "{"
                 ' and "}".
-                KugiRight = Semi
+                KugiRight = Bar
                 NoPattern = False
             Else
                 '連番指定がパターン指定がない場合（}| がないか）
-                BookMK = "(\d+)"
+                NumberPattern = "(\d+)"
                 NoPattern = True
             End If
 
             If KugiRight > 0 Then
                 Try
-                    Be = Long.Parse(TextBox1.Text.Substring(1, KugiRight - 1))
+                    EndNumber = Long.Parse(TextBox1.Text.Substring(1, KugiRight - 1))
                 Catch ex As Exception
-                    Be = -99
+                    EndNumber = -99
                 End Try
 
             Else
-                Be = -99
+                EndNumber = -99
             End If
 
 
             ' From here TextBox1 holds only the text after "}". DownloadMain saved the full text
             ' to My.Settings.URL first and puts it back when it finishes or aborts.
-            TextBox1.Text = CopyU
+            TextBox1.Text = UrlPart
 
             ' End 0, or any non-positive end, skips matching, so the start stays -1 and no range
             ' runs.
-            If Be > 0 Then
-                Dim Saku As MatchCollection
+            If EndNumber > 0 Then
+                Dim mc As MatchCollection
 
-                Saku = PaternMatch(BookMK, TextBox1.Text)   '連番指定のパターン
-                If Saku.Count = 1 Then
+                mc = PaternMatch(NumberPattern, TextBox1.Text)   '連番指定のパターン
+                If mc.Count = 1 Then
                     If NoPattern Then
-                        start_end(0) = Saku(0).Groups(1).Value
+                        start_end(0) = mc(0).Groups(1).Value
                         ' The prefix is the 10, 5 or 3 characters just before the number,
                         ' depending on its index. A number at index 13 takes the 5 characters
                         ' before it. This prefix is later searched with LastIndexOf to split the
@@ -828,40 +825,40 @@ Partial Public Class Form1
                         End If
 
                     Else
-                        start_end(0) = Saku(0).Groups(2).Value
+                        start_end(0) = mc(0).Groups(2).Value
                     End If
-                ElseIf BookMK = "" Then
-                    Be = -66
-                ElseIf Saku.Count > 1 Then
-                    Be = -88
+                ElseIf NumberPattern = "" Then
+                    EndNumber = -66
+                ElseIf mc.Count > 1 Then
+                    EndNumber = -88
                 Else
-                    Be = -77
+                    EndNumber = -77
                 End If
 
             End If
 
         Catch ex As Exception
-            Be = -77
+            EndNumber = -77
         End Try
 
         ' Codes are -99 for a non-numeric end, -88 for several matches, -77 for no match or any
         ' exception, and -66 for an empty pattern. When checkPattern rejects the braces, -99
         ' returns with no message shown here.
-        If Be < 0 Then
-            If Be = -99 Then
+        If EndNumber < 0 Then
+            If EndNumber = -99 Then
                 MessageBox.Show("連番指定の {  } から数字を取得できません。" & vbCrLf &
                                 "連番指定を見直してください。", "Error", MessageBoxButtons.OK,
                                 MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            ElseIf Be = -88 Then
+            ElseIf EndNumber = -88 Then
                 MessageBox.Show("URLの中の数字が複数検出されます。" & vbCrLf &
                                 "URLに複数の数字がある場合パターン指定が必要です。" & vbCrLf &
                                 "連番指定を見直してください。", "Error", MessageBoxButtons.OK,
                                 MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            ElseIf Be = -77 Then
+            ElseIf EndNumber = -77 Then
                 MessageBox.Show("URLの中に数字が見つかりません。" & vbCrLf &
                                 "連番指定のパターン指定を見直してください。", "Error", MessageBoxButtons.OK,
                                 MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            ElseIf Be = -66 Then
+            ElseIf EndNumber = -66 Then
                 MessageBox.Show("｜のあとにパターンの指定がありません。" & vbCrLf &
                                 "連番指定を見直してください。", "Error", MessageBoxButtons.OK,
                                 MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
@@ -870,7 +867,7 @@ Partial Public Class Form1
         End If
 
 
-        start_end(1) = Be.ToString
+        start_end(1) = EndNumber.ToString
         Return start_end
     End Function
 End Class
