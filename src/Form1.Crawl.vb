@@ -16,13 +16,10 @@ Partial Public Class Form1
         Dim Seized_Item As String = ""
         Dim title As String = ""
         Dim Word As String = ""
-        Dim AllowItem As String = ""
+        Dim ListName As String = ""
         Dim ListURL As String
-        Dim Count As Integer
         Dim URL As String
-        Dim ItemLimit As Integer
         Dim ItemChoice As Integer
-        Dim CountP As Integer
         Dim ChildPass As Boolean = False
         Dim Renewal As Boolean
         Dim ObtainSearchHit As Integer
@@ -49,11 +46,11 @@ Partial Public Class Form1
 
         '** TextBoxにURLを表示する
         If TextBox10.Text = "" Then
-            AllowItem = "URL_List"
+            ListName = "URL_List"
         Else
-            AllowItem = TextBox10.Text
+            ListName = TextBox10.Text
         End If
-        CheckURL(TargetURL & " Layer" & Layer & vbNewLine, True, AllowItem, Layer)
+        CheckURL(TargetURL & " Layer" & Layer & vbNewLine, True, ListName, Layer)
 
         ' Only the start address is checked this way. If it is itself an item file, it is listed
         ' or downloaded and nothing is crawled.
@@ -61,7 +58,7 @@ Partial Public Class Form1
             If checkItemKinds(TargetURL) Then
                 If Not UseDownload Or Not Permission Then
                     'Download対象ファイルの場合
-                    Debug("【 Item URL 】= " & TargetURL & vbNewLine, True, AllowItem, Layer)
+                    Debug("【 Item URL 】= " & TargetURL & vbNewLine, True, ListName, Layer)
                 Else 'ダウンロードを行うが、この段階での変更は初めて。
                     If Permission Then
                         Download.Folder = TextBox4.Text
@@ -125,8 +122,6 @@ Partial Public Class Form1
                     If mc.Count > 0 Then 'パターンにマッチするURLがある場合
 
                         resultD = mc.Count
-                        ItemLimit = mc.Count
-                        CountP = 0
 
                         If CheckBox13.Checked And UseDownload Then
                             WriteShortcut(TargetURL)
@@ -136,19 +131,17 @@ Partial Public Class Form1
                         If UseDownload Then HashTable(TargetURL)
 
                         If Not UseDownload Then
-                            Debug("-------------" & vbNewLine, True, AllowItem, Layer)
-                            Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, AllowItem, Layer)
+                            Debug("-------------" & vbNewLine, True, ListName, Layer)
+                            Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, ListName, Layer)
                             If UseTitlename Then
-                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle & vbNewLine, True, AllowItem, Layer)
+                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle & vbNewLine, True, ListName, Layer)
                             Else
-                                Debug("【SaveFolder】= " & TextBox4.Text & vbNewLine, True, AllowItem, Layer)
+                                Debug("【SaveFolder】= " & TextBox4.Text & vbNewLine, True, ListName, Layer)
                             End If
-                            Debug(Layer.ToString & "------------" & vbNewLine, True, AllowItem, Layer)
+                            Debug(Layer.ToString & "------------" & vbNewLine, True, ListName, Layer)
                         End If
 
                         For Each m As Match In mc
-                            CountP += 1
-                            Count = m.Groups.Count
                             Seized_Item = m.Groups("URL").Value
                             Seized_Item = ReplaceItemURL(Seized_Item)
 
@@ -178,7 +171,7 @@ Partial Public Class Form1
                                 ' Links are only listed when download mode or permission is off;
                                 ' otherwise they are downloaded.
                                 If Not UseDownload Or Not Permission Then
-                                    Debug(ListURL & vbNewLine, True, AllowItem, Layer)
+                                    Debug(ListURL & vbNewLine, True, ListName, Layer)
                                 Else 'ダウンロードを行うが、この段階での変更は初めて。
                                     Application.DoEvents()
                                     If Permission Then
@@ -251,29 +244,26 @@ Partial Public Class Form1
                         '** TotalNumberを計算
                         CountUp(mc.Count)
 
-                        ItemLimit = mc.Count
-                        CountP = 0
 
                         If Not UseDownload Then
-                            Debug("-------------" & vbNewLine, True, AllowItem, Layer)
-                            Debug("【回帰解析Pattern】= " & Pattern & vbNewLine, True, AllowItem, Layer)
-                            Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, AllowItem, Layer)
+                            Debug("-------------" & vbNewLine, True, ListName, Layer)
+                            Debug("【回帰解析Pattern】= " & Pattern & vbNewLine, True, ListName, Layer)
+                            Debug("【TargetURL】" & Layer.ToString & "= " & TargetURL & vbNewLine, True, ListName, Layer)
                             If UseTitlename Then
-                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle & vbNewLine, True, AllowItem, Layer)
+                                Debug("【SaveFolder】= " & TextBox4.Text & WebTitle & vbNewLine, True, ListName, Layer)
                             Else
-                                Debug("【SaveFolder】= " & TextBox4.Text & vbNewLine, True, AllowItem, Layer)
+                                Debug("【SaveFolder】= " & TextBox4.Text & vbNewLine, True, ListName, Layer)
                             End If
-                            Debug(Layer.ToString & "------------" & vbNewLine, True, AllowItem, Layer)
+                            Debug(Layer.ToString & "------------" & vbNewLine, True, ListName, Layer)
 
                             ' In listing mode all matched links are printed before any of them is
                             ' crawled.
                             For Each m As Match In mc
-                                Debug(m.Groups("URL").Value & vbNewLine, True, AllowItem, Layer)
+                                Debug(m.Groups("URL").Value & vbNewLine, True, ListName, Layer)
                             Next
                         End If
 
                         For Each m As Match In mc
-                            CountP += 1
                             Renewal = True
                             If UsePageTitle AndAlso Pattern.Contains("<String>") Then
                                 title = m.Groups("String").Value
@@ -610,15 +600,14 @@ Partial Public Class Form1
         md5.Clear()
         ' The key is the 32-character lowercase hex MD5 of the exact UTF-8 text, so addresses that
         ' differ only in escaping or case are distinct.
-        Dim result2 As String = System.BitConverter.ToString(data).ToLower().Replace("-", "")
+        Dim Key As String = System.BitConverter.ToString(data).ToLower().Replace("-", "")
 
-        If HashURL.Add(result2) Then
+        If HashURL.Add(Key) Then
             result = True
             HashNew = True
         Else
             result = False
         End If
-        result2 = Nothing
 
         Return result
     End Function
@@ -634,22 +623,20 @@ Partial Public Class Form1
         Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
         Dim data As Byte() = md5.ComputeHash(byteValue) 'ハッシュ値を求める 
         md5.Clear()
-        Dim result2 As String = System.BitConverter.ToString(data).ToLower().Replace("-", "")
-        If HashURL.Contains(result2) Then
+        Dim Key As String = System.BitConverter.ToString(data).ToLower().Replace("-", "")
+        If HashURL.Contains(Key) Then
             result = False
         Else
             result = True
         End If
-        result2 = Nothing
 
         Return result
     End Function
 
     Private Function checkItemKinds(ByVal LoadPath As String) As Boolean
         Dim result As Boolean = False
-        ' Items must hold at least nine extensions, written without the dot; the comparison is
-        ' case-sensitive.
-        For Count = 0 To 8
+        ' Items holds the extensions without the dot; the comparison is case-sensitive.
+        For Count = 0 To Items.Length - 1
             If LoadPath.EndsWith("." & Items(Count)) Then
                 result = True
                 Exit For
@@ -680,7 +667,6 @@ Partial Public Class Form1
     End Function
 
     Private Sub WebAccessAsync(ByVal ThisURL As String, ByRef html As StringBuilder, ByVal Referer As String)
-        Dim LastURL As String = WebURL.ToString
         Dim mc As MatchCollection
         Dim Pattern As String
         Dim EncObj As String
