@@ -84,36 +84,34 @@ Partial Public Class Form1
     End Sub
     Private Sub Label1_Click_1(sender As Object, e As EventArgs) Handles Label1.Click
         Dim Pattern As String
-        Dim Patern As String = "\{.+?\|(?<Pat>.+)\}"
-        Dim s As String, w As String, we As String, st As String
-        Dim len As Integer, len2 As Integer
+        Dim BracesPattern As String = "\{.+?\|(?<Pat>.+)\}"
+        Dim Before As String, Digits As String
+        Dim BraceEnd As Integer, GroupJoin As Integer
         Dim url As String
         Dim Mc As MatchCollection
         Button1.Focus()
-        Mc = Me.PaternMatch(Patern, TextBox1.Text)
+        Mc = Me.PaternMatch(BracesPattern, TextBox1.Text)
         If Mc.Count > 0 Then
             Pattern = Mc.Item(0).Groups("Pat").Value
             ' A failed check exits before Label1's colour is reset.
             If Not checkPattern(Pattern) Then Exit Sub
-            len = TextBox1.Text.IndexOf("}")
-            url = TextBox1.Text.Substring(len + 1)
+            BraceEnd = TextBox1.Text.IndexOf("}")
+            url = TextBox1.Text.Substring(BraceEnd + 1)
             ' The third ")(" lies between the third and fourth groups, so a step group is cut off
             ' and only the first three are matched. With three groups there are only two ")(", so
             ' the third search returns -1 and the pattern is kept.
-            len2 = Pattern.IndexOf(")(", 0)
-            len2 = Pattern.IndexOf(")(", len2 + 1)
-            len2 = Pattern.IndexOf(")(", len2 + 1)
-            If len2 > -1 Then Pattern = Pattern.Substring(0, len2 + 1)
+            GroupJoin = Pattern.IndexOf(")(", 0)
+            GroupJoin = Pattern.IndexOf(")(", GroupJoin + 1)
+            GroupJoin = Pattern.IndexOf(")(", GroupJoin + 1)
+            If GroupJoin > -1 Then Pattern = Pattern.Substring(0, GroupJoin + 1)
             Mc = Me.PaternMatch(Pattern, url)
             If Mc.Count > 0 Then
-                s = Mc.Item(0).Groups(0).Value
-                w = Mc.Item(0).Groups(1).Value
-                we = Mc.Item(0).Groups(2).Value
-                st = Mc.Item(0).Groups(3).Value
+                Before = Mc.Item(0).Groups(1).Value
+                Digits = Mc.Item(0).Groups(2).Value
                 ' The search starts at the "}" so the prefix is found in the URL part and not in
                 ' the braces. The selection then covers the serial digits, e.g. "12" after "3/".
-                TextBox1.SelectionStart = TextBox1.Text.IndexOf(w, len) + w.Length
-                TextBox1.SelectionLength = we.Length
+                TextBox1.SelectionStart = TextBox1.Text.IndexOf(Before, BraceEnd) + Before.Length
+                TextBox1.SelectionLength = Digits.Length
                 TextBox1.ScrollToCaret()
             Else
                 TextBox1.SelectionLength = 0
@@ -123,9 +121,9 @@ Partial Public Class Form1
         Label1.BackColor = SystemColors.Control
     End Sub
     Private Function checkPattern(Pattern As String) As Boolean
-        Dim c As Integer, o As Integer
-        Dim k As Integer = 0
-        Dim n As Integer = 0
+        Dim c As Integer
+        Dim Closing As Integer = 0
+        Dim Opening As Integer = 0
         If Pattern.StartsWith("{") Then
             If Not Pattern.EndsWith("}") Then
                 MessageBox.Show("連番指定は｛ ｝の中に記述します。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -135,12 +133,12 @@ Partial Public Class Form1
         ' The plain form "{34}url" has no "|" and needs no group check.
         If Not Pattern.Contains("|") Then Return True
         For c = 1 To Pattern.Length
-            If Mid(Pattern, c, 1) = "(" Then n += 1 : Continue For
-            If Mid(Pattern, c, 1) = ")" Then k += 1 : Continue For
+            If Mid(Pattern, c, 1) = "(" Then Opening += 1 : Continue For
+            If Mid(Pattern, c, 1) = ")" Then Closing += 1 : Continue For
         Next
         ' Every "(" and ")" is counted, escaped ones included. They must pair up, and there must
         ' be three pairs (step defaults to +1) or four.
-        If k <> n Or (k <> 3 And k <> 4) Then
+        If Closing <> Opening Or (Closing <> 3 And Closing <> 4) Then
             MessageBox.Show("()を4組使って次のように連番数字を指定してください。" & vbCrLf & vbCrLf _
                         & "{最終数字|(連番前方文字列)(連番数字)(連番後方文字列)(ステップ)}" & vbCrLf _
                         & "ステップ指定の（）が無い時、ステップは＋１となります。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -207,18 +205,18 @@ Partial Public Class Form1
     End Sub
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         If Busy Then Exit Sub
-        Dim Pat As String
+        Dim ListName As String
         If TextBox10.Text = "" Then
             ' An empty name falls back to "URL_List", the same "<name>_TargetURL.txt" scheme used
             ' by Debug and CheckURL.
-            Pat = "URL_List"
+            ListName = "URL_List"
         Else
-            Pat = TextBox10.Text
+            ListName = TextBox10.Text
         End If
-        If File.Exists(Folder & "\" & Pat & "_TargetURL.txt") Then
-            Process.Start("xdg-open", """" & (Folder & "\" & Pat & "_TargetURL.txt").Replace("\", "/") & """")  ' Mono opens it through the desktop's opener
+        If File.Exists(Folder & "\" & ListName & "_TargetURL.txt") Then
+            Process.Start("xdg-open", """" & (Folder & "\" & ListName & "_TargetURL.txt").Replace("\", "/") & """")  ' Mono opens it through the desktop's opener
         Else
-            MessageBox.Show(Pat & "_TargetURL.txt が存在しません。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(ListName & "_TargetURL.txt が存在しません。", "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
     End Sub
     Private Sub PictureBox4_Click(sender As Object, e As EventArgs) Handles PictureBox4.Click
@@ -360,16 +358,16 @@ Partial Public Class Form1
         OpenFileDialog1.CheckFileExists = True
         Dim window As DialogResult = OpenFileDialog1.ShowDialog()
         If window = Windows.Forms.DialogResult.OK Then
-            Dim Shortname As String
-            Shortname = OpenFileDialog1.FileName.Replace("/", "\")  ' Mono answers with "/"
+            Dim SettingFile As String
+            SettingFile = OpenFileDialog1.FileName.Replace("/", "\")  ' Mono answers with "/"
             ' For "C:\set\abc.txt" this gives "abc" as the setting name and "C:\set" as
             ' SettingFolder.
-            TextBox10.Text = Shortname.Substring(Shortname.LastIndexOf("\") + 1)
+            TextBox10.Text = SettingFile.Substring(SettingFile.LastIndexOf("\") + 1)
             TextBox10.Text = TextBox10.Text.Substring(0, TextBox10.Text.LastIndexOf("."))  '20100514
-            SettingFolder = Shortname.Substring(0, Shortname.LastIndexOf("\"))
+            SettingFolder = SettingFile.Substring(0, SettingFile.LastIndexOf("\"))
             My.Settings.SettingFolder = SettingFolder
             Newing()
-            LoadSetting(Shortname)
+            LoadSetting(SettingFile)
             ' Cleared after loading so the loaded values are not reported as unsaved edits.
             Me.Edit1 = False
             Me.Edit2 = False
