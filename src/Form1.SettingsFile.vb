@@ -15,7 +15,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub LoadSetting(filename As String)
         Dim stReader As StreamReader
-        Dim st2 As String
+        Dim line As String
         Dim tag As String
         Dim messageText As String
         Dim Repeat As Boolean
@@ -25,24 +25,24 @@ Partial Public Class Form1
         Instruction.Clear().Append("NoInstruction")
         ' Read from a copy in memory, so a value that throws below leaves the file unlocked.
         stReader = New StreamReader(New MemoryStream(File.ReadAllBytes(filename)), Encoding.Default)
-        st2 = ""
+        line = ""
         Do
-            ' When Repeat is True, st2 already holds the tag line that ended a multi-line section,
+            ' When Repeat is True, line already holds the tag line that ended a multi-line section,
             ' so it is parsed here instead of being skipped by another read.
             If Repeat = False Then
-                st2 = stReader.ReadLine()
+                line = stReader.ReadLine()
             End If
             Repeat = False
 
             ' The first line that does not start with "[" ends loading, as does an empty file.
             ' Continuation lines are only consumed inside the multi-line sections.
-            If st2 Is Nothing OrElse st2.StartsWith("[") = False Then
+            If line Is Nothing OrElse line.StartsWith("[") = False Then
                 Exit Do
             End If
             ' The tag keeps its closing bracket, e.g. "[Layer]3" gives tag "[Layer]" and text "3".
             ' A line with no "]" gives an empty tag, which stops loading.
-            tag = st2.Substring(0, st2.IndexOf("]") + 1)
-            messageText = st2.Substring(st2.IndexOf("]") + 1)
+            tag = line.Substring(0, line.IndexOf("]") + 1)
+            messageText = line.Substring(line.IndexOf("]") + 1)
 
             Select Case tag
                 Case "[Setting]"
@@ -131,9 +131,9 @@ Partial Public Class Form1
                     Repeat = False
                     If stReader.Peek() >= 0 Then
                         Do
-                            st2 = stReader.ReadLine()
-                            If st2.StartsWith("[") = False Then
-                                TextBox19.Text &= vbCrLf & "" & st2
+                            line = stReader.ReadLine()
+                            If line.StartsWith("[") = False Then
+                                TextBox19.Text &= vbCrLf & "" & line
                             Else
                                 Exit Do
                             End If
@@ -147,9 +147,9 @@ Partial Public Class Form1
                     Repeat = False
                     If stReader.Peek() >= 0 Then
                         Do
-                            st2 = stReader.ReadLine()
-                            If st2.StartsWith("[") = False Then
-                                TextBox3.Text &= vbCrLf & "" & st2
+                            line = stReader.ReadLine()
+                            If line.StartsWith("[") = False Then
+                                TextBox3.Text &= vbCrLf & "" & line
                             Else
                                 Exit Do
                             End If
@@ -163,9 +163,9 @@ Partial Public Class Form1
                     Repeat = False
                     If stReader.Peek() >= 0 Then
                         Do
-                            st2 = stReader.ReadLine()
-                            If st2.StartsWith("[") = False Then
-                                TextBox3.Text &= vbCrLf & "" & st2
+                            line = stReader.ReadLine()
+                            If line.StartsWith("[") = False Then
+                                TextBox3.Text &= vbCrLf & "" & line
                             Else
                                 Exit Do
                             End If
@@ -178,9 +178,9 @@ Partial Public Class Form1
                     Instruction.Clear().Append(messageText)
                     Repeat = False
                     Do
-                        st2 = stReader.ReadLine()
-                        If st2 IsNot Nothing AndAlso st2.StartsWith("[") = False Then
-                            messageText = st2
+                        line = stReader.ReadLine()
+                        If line IsNot Nothing AndAlso line.StartsWith("[") = False Then
+                            messageText = line
                             Instruction.Append(vbCrLf & "" & messageText)
                         Else
                             Exit Do
@@ -208,7 +208,7 @@ Partial Public Class Form1
     Private Sub PictureBox6_Click(sender As Object, e As EventArgs) Handles PictureBox6.Click
         Dim res As System.Windows.Forms.DialogResult
         If Busy = True Then Exit Sub
-        Dim filename As String = SettingFolder & "\" & TextBox10.Text & ".txt"
+        Dim filename As String
         ' Timer1 is paused while the modal dialog is open and restarted at the end.
         Timer1.Stop()
         SaveFileDialog1.InitialDirectory = SettingFolder
@@ -326,16 +326,15 @@ Partial Public Class Form1
             End If
 
             Dim args As String = TextBox1.Text
-            Dim p1 As String = args.IndexOf("}")
-            If p1 > -1 Then args = args.Substring(p1 + 1)
+            Dim BraceEnd As Integer = args.IndexOf("}")
+            If BraceEnd > -1 Then args = args.Substring(BraceEnd + 1)
             ' Inner quotes become \" so the quoted address stays a single argument, e.g. a"b is
             ' passed as "a\"b".
             args = args.Replace("""", "\""")
             mystartinfo.FileName = AidApplication
             mystartinfo.Arguments = """" & args & """"
-            Dim myprocess As System.Diagnostics.Process
             ' The helper is started without waiting for it to exit.
-            myprocess = System.Diagnostics.Process.Start(mystartinfo)
+            System.Diagnostics.Process.Start(mystartinfo)
 
         End If
         Timer1.Start()
