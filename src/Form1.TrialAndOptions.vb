@@ -16,55 +16,55 @@ Partial Public Class Form1
         Dim matchR As MatchCollection
 
         Dim sourcePtn As String
-        Dim PosUseExt As String
+        Dim WordText As String
         Dim chPat As String
-        Dim StrRegx() As String = {".jpg", "0", "0", "False", "False", "False"}
+        Dim Fields() As String = {".jpg", "0", "0", "False", "False", "False"}
         Dim sb As New StringBuilder("initial", 10000)
         Dim MultiItem As Boolean
-        Dim halfItem() As String = {".jpg", "OR", ".gif"}
-        Dim ReExp As Boolean = False
-        Dim ReCount As Integer = 0
+        Dim WordList() As String = {".jpg", "OR", ".gif"}
+        Dim OrMode As Boolean = False
+        Dim Listed As Integer = 0
         ' The focused box decides which pattern is tested. With no relevant focus, the last PatID
         ' is reused, and an unknown PatID falls back to PageURL.
         If TextBox19.Focused Or TextBox13.Focused Or TextBox14.Focused Then
-            PosUseExt = My.Settings.Ext
+            WordText = My.Settings.Ext
             frm3.Label5.Text = "PageURL"
             PatID = 1
         ElseIf TextBox3.Focused Or TextBox15.Focused Or TextBox16.Focused Then
-            PosUseExt = My.Settings.Ext2
+            WordText = My.Settings.Ext2
             frm3.Label5.Text = "ItemURL"
             PatID = 2
         ElseIf TextBox12.Focused Then
-            PosUseExt = My.Settings.Ext3
+            WordText = My.Settings.Ext3
             frm3.Label5.Text = "SubFolder"
             PatID = 3
         ElseIf TextBox5.Focused Then
-            PosUseExt = My.Settings.Ext4
+            WordText = My.Settings.Ext4
             frm3.Label5.Text = "ChildFolder"
             PatID = 4
         ElseIf TextBox2.Focused Then
-            PosUseExt = My.Settings.Ext5
+            WordText = My.Settings.Ext5
             frm3.Label5.Text = "KeyWord"
             PatID = 5
         Else
             Select Case PatID
                 Case 1
-                    PosUseExt = My.Settings.Ext
+                    WordText = My.Settings.Ext
                     frm3.Label5.Text = "PageURL"
                 Case 2
-                    PosUseExt = My.Settings.Ext2
+                    WordText = My.Settings.Ext2
                     frm3.Label5.Text = "ItemURL"
                 Case 3
-                    PosUseExt = My.Settings.Ext3
+                    WordText = My.Settings.Ext3
                     frm3.Label5.Text = "SubFolder"
                 Case 4
-                    PosUseExt = My.Settings.Ext4
+                    WordText = My.Settings.Ext4
                     frm3.Label5.Text = "ChildFolder"
                 Case 5
-                    PosUseExt = My.Settings.Ext5
+                    WordText = My.Settings.Ext5
                     frm3.Label5.Text = "KeyWord"
                 Case Else
-                    PosUseExt = My.Settings.Ext
+                    WordText = My.Settings.Ext
                     frm3.Label5.Text = "PageURL"
                     PatID = 1
             End Select
@@ -88,63 +88,63 @@ Partial Public Class Form1
             MultiItem = True
         End If
         ' KeyWord, and ChildFolder with CheckBox20, skip the Form3 step, so KeyWord stays empty
-        ' and StrRegx keeps its initial values.
+        ' and Fields keeps its initial values.
         If MultiItem = False Then
             ShiftF = My.Settings.ShiftF
 
             ShiftR = My.Settings.ShiftR
             ' Form3 receives and returns ※-separated fields: extension words, front shift, rear
             ' shift, and on return the two mode flags read further down.
-            frm3.Tag = PosUseExt & "※" & ShiftF & "※" & ShiftR & "※" & PatID.ToString
+            frm3.Tag = WordText & "※" & ShiftF & "※" & ShiftR & "※" & PatID.ToString
 
             frm3.ShowDialog()
 
-            StrRegx = frm3.Tag.split("※")
+            Fields = frm3.Tag.split("※")
 
             ' An empty first field is treated as cancel.
-            If StrRegx(0) = "" Then Exit Sub
+            If Fields(0) = "" Then Exit Sub
             ' Repeated spaces are collapsed so that the split below gives one entry per word; "a
             ' OR  b" becomes three items, not five.
-            While StrRegx(0).Contains("  ")
-                StrRegx(0) = StrRegx(0).Replace("  ", " ")
+            While Fields(0).Contains("  ")
+                Fields(0) = Fields(0).Replace("  ", " ")
             End While
             ' Accepted forms are one word, two words (treated as AND), or "a OR b" / "a AND b" in
             ' upper or lower case. Any other three-word form, or more words, ends the trial.
-            halfItem = CType(StrRegx(0), String).Split(" ")
-            If halfItem.Length = 3 Then
+            WordList = Fields(0).Split(" ")
+            If WordList.Length = 3 Then
 
-                If halfItem(1) = "OR" Or halfItem(1) = "or" Then
-                    ReExp = True
-                    halfItem(1) = halfItem(2)
-                ElseIf halfItem(1) = "AND" Or halfItem(1) = "and" Then
-                    halfItem(1) = halfItem(2)
+                If WordList(1) = "OR" Or WordList(1) = "or" Then
+                    OrMode = True
+                    WordList(1) = WordList(2)
+                ElseIf WordList(1) = "AND" Or WordList(1) = "and" Then
+                    WordList(1) = WordList(2)
                 Else
                     Exit Sub
                 End If
-            ElseIf halfItem.Length > 2 Then
+            ElseIf WordList.Length > 2 Then
                 ' More than three words ends the trial.
                 Exit Sub
             End If
 
             ' Only dots are escaped; ".jpg" becomes "\.jpg" so that it matches a literal dot.
-            KeyWord = halfItem(0).Replace(".", "\.")
-            PosUseExt = StrRegx(0)
-            My.Settings.ShiftF = StrRegx(1)
-            My.Settings.ShiftR = StrRegx(2)
-            ShiftF = StrRegx(1)
+            KeyWord = WordList(0).Replace(".", "\.")
+            WordText = Fields(0)
+            My.Settings.ShiftF = Fields(1)
+            My.Settings.ShiftR = Fields(2)
+            ShiftF = Fields(1)
 
-            ShiftR = StrRegx(2)
+            ShiftR = Fields(2)
         End If
         My.Settings.URL = TextBox1.Text
 
         '=============================================================================================================================================
         '1行目から取得する場合
-        'PageURLから   PosUseExt≒My.Settings.Ext        KeyWorkはTB13
-        'ItemURLから   PosUseExt≒My.Settings.Ext2       KeyWordはTB15
+        'PageURLから   WordText≒My.Settings.Ext        KeyWorkはTB13
+        'ItemURLから   WordText≒My.Settings.Ext2       KeyWordはTB15
 
-        'ChildFolderから   PosUseExt≒My.Settings.Ext4(PatID=4)      KeyWordはTB5,またはTB2
+        'ChildFolderから   WordText≒My.Settings.Ext4(PatID=4)      KeyWordはTB5,またはTB2
 
-        'UsePageURLがfalseの場合   SubFolderから   PosUseExt≒My.Settings.Ext3(PatID=3)     KeyWordはTB12
+        'UsePageURLがfalseの場合   SubFolderから   WordText≒My.Settings.Ext3(PatID=3)     KeyWordはTB12
         'UsePageURLがTrueの場合　 ItemURLから AddItemURLによって追加された部分を取得する
         '=============================================================================================================================================
         Dim LastNumber() As String = GetLastNumber()
@@ -158,23 +158,23 @@ Partial Public Class Form1
         Select Case PatID
             Case 1
                 frm2.TextBox3.Text = TextBox19.Text
-                My.Settings.Ext = PosUseExt
+                My.Settings.Ext = WordText
                 SRkeyW = sRKey1
             Case 2
                 frm2.TextBox3.Text = TextBox3.Text
-                My.Settings.Ext2 = PosUseExt
+                My.Settings.Ext2 = WordText
                 SRkeyW = sRKey2
             Case 3
                 frm2.TextBox3.Text = chPat
-                My.Settings.Ext3 = PosUseExt
+                My.Settings.Ext3 = WordText
                 SRkeyW = sRKey3
             Case 4
                 frm2.TextBox3.Text = chPat
-                My.Settings.Ext4 = PosUseExt
+                My.Settings.Ext4 = WordText
                 SRkeyW = sRKey4
             Case 5
                 frm2.TextBox3.Text = chPat
-                My.Settings.Ext5 = PosUseExt
+                My.Settings.Ext5 = WordText
                 SRkeyW = sRKey5
             Case Else
                 Exit Sub
@@ -207,8 +207,8 @@ Partial Public Class Form1
                     frm2.ListBox1.Items.Add(TextBox1.Text)
                 Else
 
-                    If StrRegx(3) = "False" Then     '一語選択の場合
-                        If StrRegx(4) = "True" Then      '文字列の終わりを拡張子の後ろの">の直前に置く場合
+                    If Fields(3) = "False" Then     '一語選択の場合
+                        If Fields(4) = "True" Then      '文字列の終わりを拡張子の後ろの">の直前に置く場合
                             ' Captures the whole tag containing the keyword plus the text and the
                             ' next tag after it: for KeyWord "\.jpg", <a href="p/1.jpg">cap</a>
                             ' yields all of it, while the shorter pattern below yields only <a
@@ -221,27 +221,27 @@ Partial Public Class Form1
                         '====================================================================================================
                         '①２語選択でAND条件の場合
                         '====================================================================================================
-                        If Not ReExp Then
+                        If Not OrMode Then
                             If matchR.Count > 0 Then
                                 For Each ma As Match In matchR
-                                    If halfItem.Length > 1 Then
+                                    If WordList.Length > 1 Then
                                         ' A leading "^" on the second word inverts the test: ".jpg
                                         ' AND ^thumb" keeps tags that contain .jpg but not
                                         ' "thumb".
-                                        If halfItem(1).StartsWith("^") Then
-                                            If Not ma.Groups(1).Value.Contains(halfItem(1).Substring(1)) Then
+                                        If WordList(1).StartsWith("^") Then
+                                            If Not ma.Groups(1).Value.Contains(WordList(1).Substring(1)) Then
                                                 frm2.ListBox1.Items.Add(ma.Groups(1).Value)
-                                                ReCount += 1
+                                                Listed += 1
                                             End If
                                         Else
-                                            If ma.Groups(1).Value.Contains(halfItem(1)) Then
+                                            If ma.Groups(1).Value.Contains(WordList(1)) Then
                                                 frm2.ListBox1.Items.Add(ma.Groups(1).Value)
-                                                ReCount += 1
+                                                Listed += 1
                                             End If
                                         End If
                                     Else
                                         frm2.ListBox1.Items.Add(ma.Groups(1).Value)
-                                        ReCount += 1
+                                        Listed += 1
                                     End If
                                 Next
                             End If
@@ -252,11 +252,11 @@ Partial Public Class Form1
                             If matchR.Count > 0 Then
                                 For Each ma As Match In matchR
                                     frm2.ListBox1.Items.Add(ma.Groups(1).Value)
-                                    ReCount += 1
+                                    Listed += 1
                                 Next
                             End If
-                            If halfItem.Length > 1 Then
-                                If halfItem(1).StartsWith("^") Then
+                            If WordList.Length > 1 Then
+                                If WordList(1).StartsWith("^") Then
                                     ' Negation is rejected in OR mode. The dialog has only an OK
                                     ' button, so the trial always ends here and Form2 is not
                                     ' shown; Timer1 is started again first.
@@ -269,11 +269,11 @@ Partial Public Class Form1
 
                                 End If
                                 ' Dots are escaped as in the first word.
-                                halfItem(1) = halfItem(1).Replace(".", "\.")
-                                If StrRegx(4) = "True" Then      '文字列の終わりを拡張子の後ろの">の直前に置く場合
-                                    sourcePtn = "(<[^>]+?" & halfItem(1) & "[^>]*?>[^<]*?<[^>]+?>)"
+                                WordList(1) = WordList(1).Replace(".", "\.")
+                                If Fields(4) = "True" Then      '文字列の終わりを拡張子の後ろの">の直前に置く場合
+                                    sourcePtn = "(<[^>]+?" & WordList(1) & "[^>]*?>[^<]*?<[^>]+?>)"
                                 Else
-                                    sourcePtn = "(<[^>]+?" & halfItem(1) & "[^>]*?>)"
+                                    sourcePtn = "(<[^>]+?" & WordList(1) & "[^>]*?>)"
                                 End If
                                 matchR = PaternMatch(sourcePtn, sb.ToString)
 
@@ -283,7 +283,7 @@ Partial Public Class Form1
                                         ' again. FindStringExact ignores case.
                                         If frm2.ListBox1.FindStringExact(ma.Groups(1).Value) = -1 Then
                                             frm2.ListBox1.Items.Add(ma.Groups(1).Value)
-                                            ReCount += 1
+                                            Listed += 1
                                         End If
                                     Next
                                 End If
@@ -291,7 +291,7 @@ Partial Public Class Form1
                         End If
 
 
-                        frm2.Label6.Text = ReCount.ToString
+                        frm2.Label6.Text = Listed.ToString
                     Else    'キーワードを絞り込む場合
 
                         ' Narrowing mode: up to ShiftF characters before the keyword on the same
@@ -335,23 +335,23 @@ Partial Public Class Form1
                 frm2.ShowDialog()
                 Me.Visible = True
 
-                StrRegx = frm2.Tag.split("※")
+                Fields = frm2.Tag.split("※")
 
                 ' An empty first field means no pattern was returned and the text boxes keep their
                 ' contents.
-                If StrRegx(0) <> "" Then
+                If Fields(0) <> "" Then
                     ' For SubFolder, ChildFolder and KeyWord, the parentheses removed by checkPat
                     ' are put back around the returned pattern.
                     If chPat <> "" Then
-                        chPat = "(" & StrRegx(0) & ")"
+                        chPat = "(" & Fields(0) & ")"
                     Else
-                        chPat = StrRegx(0)
+                        chPat = Fields(0)
                     End If
                     Select Case PatID
                         Case 1
-                            TextBox19.Text = StrRegx(0)
+                            TextBox19.Text = Fields(0)
                         Case 2
-                            TextBox3.Text = StrRegx(0)
+                            TextBox3.Text = Fields(0)
                         Case 3
                             TextBox12.Text = chPat
                         Case 4
@@ -365,25 +365,25 @@ Partial Public Class Form1
                 ' error, which the Catch reports as a matching failure.
                 Select Case PatID
                     Case 1
-                        sRKey1 = StrRegx(1)
+                        sRKey1 = Fields(1)
                     Case 2
-                        sRKey2 = StrRegx(1)
+                        sRKey2 = Fields(1)
                     Case 3
-                        sRKey3 = StrRegx(1)
+                        sRKey3 = Fields(1)
                     Case 4
-                        sRKey4 = StrRegx(1)
+                        sRKey4 = Fields(1)
                     Case 5
-                        sRKey5 = StrRegx(1)
+                        sRKey5 = Fields(1)
                 End Select
                 ' Only PageURL and ItemURL return the two extra condition fields.
-                If StrRegx.Length = 4 Then
+                If Fields.Length = 4 Then
                     Select Case PatID
                         Case 1
-                            TextBox13.Text = StrRegx(2)
-                            TextBox14.Text = StrRegx(3)
+                            TextBox13.Text = Fields(2)
+                            TextBox14.Text = Fields(3)
                         Case 2
-                            TextBox15.Text = StrRegx(2)
-                            TextBox16.Text = StrRegx(3)
+                            TextBox15.Text = Fields(2)
+                            TextBox16.Text = Fields(3)
 
                     End Select
                 End If
@@ -436,23 +436,23 @@ Partial Public Class Form1
     ''' </summary>
     Private Function cancelNumber(str As String) As String
         Dim i, j As Integer
-        Dim Rtntb12 As String
+        Dim result As String
         If checkNumber(Mid(str, 1, 1)) Then
             If Not checkNumber(Mid(str, 2, 1)) AndAlso Mid(str, 2, 1) <> "-" Then
-                Rtntb12 = Mid(str, 2, 1)
+                result = Mid(str, 2, 1)
             Else
-                Rtntb12 = ""
+                result = ""
             End If
         ElseIf Mid(str, 1, 1) = "-" Then
-            Rtntb12 = If(checkNumber(Mid(str, 2, 1)) OrElse Mid(str, 2, 1) = "-", "", Mid(str, 2, 1))
+            result = If(checkNumber(Mid(str, 2, 1)) OrElse Mid(str, 2, 1) = "-", "", Mid(str, 2, 1))
         Else
-            Rtntb12 = Mid(str, 1, 2)
+            result = Mid(str, 1, 2)
         End If
 
         For i = 3 To str.Length
 
             If Mid(str, i, 1) = vbLf Then
-                Rtntb12 = Rtntb12 & Mid(str, i, 1)
+                result = result & Mid(str, i, 1)
                 ' Moves i forward inside the For loop. Past the end, Mid returns "" and appending
                 ' it changes nothing.
                 For j = 1 To 3
@@ -461,17 +461,17 @@ Partial Public Class Form1
                     ElseIf Mid(str, i, 1) = "-" Then
                     ElseIf Mid(str, i, 1) = Chr(13) Then
                         i += 1
-                        Rtntb12 = Rtntb12 & Mid(str, i, 1)
+                        result = result & Mid(str, i, 1)
                     Else
-                        Rtntb12 = Rtntb12 & Mid(str, i, 1)
+                        result = result & Mid(str, i, 1)
                     End If
                 Next
             Else
-                Rtntb12 = Rtntb12 & Mid(str, i, 1)
+                result = result & Mid(str, i, 1)
             End If
 
         Next
-        Return Rtntb12
+        Return result
     End Function
 
     ''' <summary>
