@@ -523,11 +523,9 @@ Public Class AsyncDownload
                                      ByVal savefolder As StringBuilder) As Boolean
 
         Dim dlStored As Boolean = False
-        Dim query As String
-        Dim fname As String
-        Dim fbase As String
+        Dim SaveName As String
+        Dim BaseName As String
         Dim urlString As String
-        Dim formtotal As New System.Collections.Specialized.NameValueCollection
         Dim Number As Integer
         ' Both flags are cleared on every call, so a caller retrying in a loop sees only the
         ' latest attempt.
@@ -560,31 +558,30 @@ Public Class AsyncDownload
         '
         ' Split LAST D/L FILENAME ENTRY from [URL/FILENAME.EXT] 
         '
-        query = Path.ToString.Substring(Path.ToString.LastIndexOf("/") + 1)
+        SaveName = Path.ToString.Substring(Path.ToString.LastIndexOf("/") + 1)
         Try
-            If query.Contains("?") Then
+            If SaveName.Contains("?") Then
                 ' If RestoreQuery throws, the raw text keeps its '?'. checkLinkURL then rejects
                 ' it, so the entry is skipped without an error flag.
-                query = RestoreQuery(query)
+                SaveName = RestoreQuery(SaveName)
             End If
         Catch ex As Exception
-            query = Path.ToString.Substring(Path.ToString.LastIndexOf("/") + 1)
+            SaveName = Path.ToString.Substring(Path.ToString.LastIndexOf("/") + 1)
         End Try
-        fname = query
-        fbase = query
+        BaseName = SaveName
         ' Returning True tells the caller this entry is consumed, so it is not retried.
-        If checkLinkURL(query) = False Then Return True
+        If checkLinkURL(SaveName) = False Then Return True
 
         Try
-            SaveNameF.Replace(SaveNameF.ToString, savefolder.ToString & "\" & query)
+            SaveNameF.Replace(SaveNameF.ToString, savefolder.ToString & "\" & SaveName)
             Number = 0
             ' Finds the first name not already on disk by inserting a three-digit counter before
             ' every period of the base name, or after a name without one. Example: if photo.jpg
             ' exists, try photo-001.jpg, then photo-002.jpg.
             While System.IO.File.Exists(SaveNameF.ToString)
                 Number += 1
-                query = If(fbase.Contains("."), fbase.Replace(".", "-" & Number.ToString("d3") & "."), fbase & "-" & Number.ToString("d3")) ' BASE NAME TO NEXT FILENAME
-                SaveNameF.Replace(SaveNameF.ToString, savefolder.ToString & "\" & query) ' NEXT FILENAME TO SAVENAME
+                SaveName = If(BaseName.Contains("."), BaseName.Replace(".", "-" & Number.ToString("d3") & "."), BaseName & "-" & Number.ToString("d3")) ' BASE NAME TO NEXT FILENAME
+                SaveNameF.Replace(SaveNameF.ToString, savefolder.ToString & "\" & SaveName) ' NEXT FILENAME TO SAVENAME
 
             End While
             ' Path and Refer are the caller's shared fileURL and fileReferer builders, so the
@@ -824,10 +821,10 @@ Public Class AsyncDownload
     '
     Private Function checkLinkURL(ByVal Path As String) As Boolean
         ' Any one of these path or wildcard characters rejects the name.
-        Dim s() As String = {"\", "/", ":", "*", "?", "<", ">", "|"}
+        Dim Forbidden() As String = {"\", "/", ":", "*", "?", "<", ">", "|"}
 
         Dim Flag As Boolean = True
-        For Each Item As String In s
+        For Each Item As String In Forbidden
             If Path.Contains(Item) Then
                 Flag = False
                 Exit For
@@ -845,16 +842,16 @@ Public Class AsyncDownload
         ' parameter value ending in a period and three word characters, so view?file=photo.jpg
         ' gives photo.jpg. With no match, MC(0) throws, and the caller catches it.
         Dim MC As MatchCollection
-        Dim Patern As String
+        Dim Pattern As String
 
-        Dim Folder As Integer = FileName.IndexOf("?")
+        Dim QueryMark As Integer = FileName.IndexOf("?")
         Dim Period As Integer = FileName.IndexOf(".")
-        If Folder > Period Then
-            Patern = "(.+?)\?"
-            MC = Form1.PaternMatch(Patern, FileName)
+        If QueryMark > Period Then
+            Pattern = "(.+?)\?"
+            MC = Form1.PaternMatch(Pattern, FileName)
         Else
-            Patern = "\?[^.]+?=([^=]+?\.\w{3})"
-            MC = Form1.PaternMatch(Patern, FileName)
+            Pattern = "\?[^.]+?=([^=]+?\.\w{3})"
+            MC = Form1.PaternMatch(Pattern, FileName)
         End If
         Return MC(0).Groups(1).Value
     End Function
