@@ -180,8 +180,6 @@ Partial Public Class Form1
         AdjScale = GetDeviceCaps(hDc, 88) / 96.0#
         ' Releases the screen device context taken by GetDC(0) above.
         ReleaseDC(Nothing, hDc)
-        Dim MyDispY As Integer = Screen.PrimaryScreen.Bounds.Height
-        Dim MyDispX As Integer = Screen.PrimaryScreen.Bounds.Width
         Wide = My.Settings.Wide
         If Wide Then
             Button7.Text = "Close   "
@@ -193,10 +191,10 @@ Partial Public Class Form1
         CheckBox6.Checked = My.Settings.Open
         ' Width already reflects the wide or narrow layout here, so a saved position that would
         ' push the window off the primary screen falls back to 10.
-        If My.Settings.FX < 0 Or My.Settings.FX > MyDispX - Width Then
+        If My.Settings.FX < 0 Or My.Settings.FX > winWidth - Width Then
             My.Settings.FX = 10
         End If
-        If My.Settings.FY < 0 Or My.Settings.FY > MyDispY - Height Then
+        If My.Settings.FY < 0 Or My.Settings.FY > winHeight - Height Then
             My.Settings.FY = 10
         End If
         Location = New Point(My.Settings.FX, My.Settings.FY)
@@ -397,7 +395,7 @@ Partial Public Class Form1
         End If
         CheckBox21.Checked = My.Settings.Crush
         '既定値変更可能値仕上げ
-        NumericUpDown1.Value = CDec(My.Settings.LimitLayer)
+        NumericUpDown1.Value = My.Settings.LimitLayer
         LimitLayer = My.Settings.LimitLayer
         SettingFolder = My.Settings.SettingFolder
         ' This setting applies to the whole process. It enables TLS 1.1 and 1.2, which .NET 4.5.2
@@ -408,7 +406,7 @@ Partial Public Class Form1
             PtrnPath = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             My.Settings.PtrnPath = PtrnPath
         End If
-        NumericUpDown2.Value = CDec(My.Settings.OverMin)
+        NumericUpDown2.Value = My.Settings.OverMin
         '非同期処理の値設定
         Download.OverTime = CInt(NumericUpDown2.Value)
         DownloadChannel = My.Settings.DownloadChannel

@@ -96,12 +96,11 @@ Partial Public Class Form1
     End Function
 
     ''' <summary>
-    ''' The second argument selects which capability is returned, whatever the parameter is named. A
-    ''' horizontal dots-per-inch query gives 96 at 100% display scaling and 144 at 150%, a ratio of
-    ''' 1.5.
+    ''' The second argument selects which capability is returned. A horizontal dots-per-inch query
+    ''' gives 96 at 100% display scaling and 144 at 150%, a ratio of 1.5.
     ''' </summary>
     <System.Runtime.InteropServices.DllImport("GDI32.dll")>
-    Public Shared Function GetDeviceCaps(ByVal hdc As IntPtr, ByVal LOGPIXELSX As Integer) As Integer
+    Public Shared Function GetDeviceCaps(ByVal hdc As IntPtr, ByVal nIndex As Integer) As Integer
     End Function
 
     ''' <summary>
