@@ -388,8 +388,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub SetFont2(TexFont As Font)
-        Dim fn As Font = My.Settings.Font
-
         TextBox1.Font = New Font(TexFont.Name, 11)
         TextBox3.Font = New Font(TexFont.Name, 10)
         TextBox19.Font = New Font(TexFont.Name, 10)
@@ -404,7 +402,6 @@ Partial Public Class Form1
 
     Private Sub ContextMenuStrip1_Opening1(sender As Object, e As CancelEventArgs) Handles ContextMenuStrip1.Opening
         Dim TextC As Control = ContextMenuStrip1.SourceControl
-        Dim text As String = TextC.Name
         ' Resize is offered only on a box that is currently enlarged.
         ResizeToolStripMenuItem.Enabled = False
         If TextC.Name = "TextBox1" AndAlso Over1 Then
