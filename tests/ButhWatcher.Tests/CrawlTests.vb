@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Jobs 2, 3 and 4: crawl and list, numbered ranges, list-file mode.</summary>
+''' <summary>Crawl and list, numbered ranges, list-file mode.</summary>
 Public Class CrawlTests
     Inherits WebTest
 

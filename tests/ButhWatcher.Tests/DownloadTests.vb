@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Threading
 
 ''' <summary>
-''' Job 5: downloads. The licence check refuses, so each test begins behind it by giving Form1
+''' Downloads. The licence check refuses, so each test begins behind it by giving Form1
 ''' the permission itself.
 ''' </summary>
 Public Class DownloadTests

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 7: settings files, the instruction and 初期化.</summary>
+''' <summary>Settings files, the instruction and 初期化.</summary>
 Public Class SettingsTests
     Inherits FormTest
 

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports ButhWatcher.My
 
-''' <summary>Job 1: start and close.</summary>
+''' <summary>Start and close.</summary>
 Public Class StartTests
     Inherits FormTest
 

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Threading
 
-''' <summary>Jobs 6, 9 and 10: stopping a run, the keyword survey and the duplicate table.</summary>
+''' <summary>Stopping a run, the keyword survey and the duplicate table.</summary>
 Public Class SurveyTests
     Inherits WebTest
 

@@ -3,7 +3,7 @@ Imports System.IO
 Imports System.Text
 Imports Microsoft.VisualBasic.ApplicationServices
 
-''' <summary>Jobs 11 to 14: clipboard watch, command line, window and text tools, opening things outside.</summary>
+''' <summary>Clipboard watch, command line, window and text tools, opening things outside.</summary>
 Public Class ToolsTests
     Inherits WebTest
 

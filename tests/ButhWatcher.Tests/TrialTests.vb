@@ -1,4 +1,4 @@
-''' <summary>Job 8: the pattern trial, Form3 for the words and Form2 for the pattern.</summary>
+''' <summary>The pattern trial, Form3 for the words and Form2 for the pattern.</summary>
 Public Class TrialTests
     Inherits WebTest
 
