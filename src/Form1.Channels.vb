@@ -18,16 +18,12 @@ Partial Public Class Form1
         End If
 
         If Busy Then
-            With Download
-                ' SetChannel is assigned before ChangeChannel is raised, so the new count is
-                ' already in place once the flag is set.
-                Download.SetChannel = DownloadChannel
-                Download.ChangeChannel = True
-            End With
+            ' SetChannel is assigned before ChangeChannel is raised, so the new count is
+            ' already in place once the flag is set.
+            Download.SetChannel = DownloadChannel
+            Download.ChangeChannel = True
         Else
-            With Download
-                Download.MaxDownload = DownloadChannel
-            End With
+            Download.MaxDownload = DownloadChannel
             ' The bar has one step per channel, so with 16 channels it runs from 0 to 16.
             With Me.ProgressBar2
                 .Minimum = 0
