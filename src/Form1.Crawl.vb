@@ -885,7 +885,7 @@ Partial Public Class Form1
         ' The Finally always sets ObtainStreamComp, so the wait loops end on success, failure and
         ' cancellation alike.
         Try
-            Dim JIS As Encoding = Encoding.GetEncoding(CharactorSet)
+            Dim PageEncoding As Encoding = Encoding.GetEncoding(CharactorSet)
             '取得に成功したときは、出力する
             If Not e.Cancelled AndAlso e.Error Is Nothing Then
                 ' The Replace below needs a non-empty old value, so the emptied buffer gets a

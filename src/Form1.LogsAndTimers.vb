@@ -192,13 +192,13 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
-        Dim window As DialogResult
+        Dim answer As DialogResult
         If Busy Then Exit Sub
         FolderBrowserDialog1.Description = "フォルダの選択" & vbCrLf & vbCrLf & Folder
         FolderBrowserDialog1.ShowNewFolderButton = True
         FolderBrowserDialog1.SelectedPath = Folder
-        window = FolderBrowserDialog1.ShowDialog()
-        If window = Windows.Forms.DialogResult.OK Then
+        answer = FolderBrowserDialog1.ShowDialog()
+        If answer = Windows.Forms.DialogResult.OK Then
             Folder = FolderBrowserDialog1.SelectedPath.Replace("/", "\")  ' Mono answers with "/"
             TextBox4.Text = Folder
         End If
@@ -356,8 +356,8 @@ Partial Public Class Form1
         OpenFileDialog1.DereferenceLinks = False
         OpenFileDialog1.Filter = "テキストファイル|*.txt"
         OpenFileDialog1.CheckFileExists = True
-        Dim window As DialogResult = OpenFileDialog1.ShowDialog()
-        If window = Windows.Forms.DialogResult.OK Then
+        Dim answer As DialogResult = OpenFileDialog1.ShowDialog()
+        If answer = Windows.Forms.DialogResult.OK Then
             Dim SettingFile As String
             SettingFile = OpenFileDialog1.FileName.Replace("/", "\")  ' Mono answers with "/"
             ' For "C:\set\abc.txt" this gives "abc" as the setting name and "C:\set" as
