@@ -8,7 +8,6 @@ Partial Public Class Form1
     Public Sub Debug(item As String, Newly As Boolean, Fname As String, Layer As Integer) '20181031
         ' While SearchWord is set nothing is logged, and a pending Log part is kept for later.
         If SearchWord Then Exit Sub
-        Dim Dw As StreamWriter
         Dim Dbreak As String = ""
         Try
             ' Newly is the StreamWriter append flag: True appends and False overwrites. A missing
@@ -18,8 +17,7 @@ Partial Public Class Form1
             ' Then the whole line is written at once.
             If item.EndsWith(vbCrLf) Then
                 Log += item.Replace(vbCrLf, "")
-                Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
-                Using Dw
+                Using Dw As New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
                     Dw.WriteLine(Dbreak & Log)
                 End Using
                 Log = ""
@@ -37,7 +35,6 @@ Partial Public Class Form1
     Public Sub CheckURL(item As String, Newly As Boolean, Fname As String, Layer As Integer) '20181031
         If Not CheckOut Then Exit Sub
         If SearchWord Then Exit Sub
-        Dim Dw As StreamWriter
         ' Each layer adds one "・" after "Ｕ", so layer 2 gives "Ｕ・・". Layer 0 or less gives just
         ' "Ｕ".
         Dim Dbreak As String = "Ｕ"
@@ -49,8 +46,7 @@ Partial Public Class Form1
             Next
             If item.EndsWith(vbCrLf) Then
                 Log += item.Replace(vbCrLf, "")
-                Dw = New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
-                Using Dw
+                Using Dw As New StreamWriter(Folder & "\" & Fname & "_TargetURL.txt", Newly, System.Text.Encoding.Default)
                     Dw.WriteLine(Dbreak & Log)
                 End Using
                 Log = ""
